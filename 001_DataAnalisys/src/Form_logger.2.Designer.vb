@@ -1,0 +1,56 @@
+Partial Class Form_logger
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents LoggerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaveConfigurationToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LoggerToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ConnectToLoggerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SendConfigurationToLoggerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ReceiveConfigurationFromLoggerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents FirmwareToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents ComboBox2 As ComboBox
+    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents DataGridView1 As DataGridView
+    Friend WithEvents DataGridView2 As DataGridView
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents DataGridView4 As DataGridView
+    Friend WithEvents Label11 As Label
+    Friend WithEvents DataGridView5 As DataGridView
+    Friend WithEvents Label12 As Label
+    Friend WithEvents DataGridView3 As DataGridView
+    Friend WithEvents SaveConfigurationAsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents DownloadToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ScanForDatasetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DownloadDatasetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ClearLoggerMemoryToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ListBox1 As ListBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents TextBox4 As TextBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents TextBox3 As TextBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents TextBox2 As TextBox
+    Friend WithEvents Button3 As Button
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents Label21 As Label
+End Class
