@@ -528,16 +528,16 @@ Partial Public Class Form_AI_Analist
 
                 ' Renames lowercase math functions to NCalc's capitalized built-ins (Atan2, Sqrt,
                 ' Abs, Sin, Cos, Tan, Log).
-                rawExpression = rawExpression.Replace("atan2", "Atan2", StringComparison.OrdinalIgnoreCase)
-                rawExpression = rawExpression.Replace("atan", "Atan", StringComparison.OrdinalIgnoreCase)
-                rawExpression = rawExpression.Replace("sqrt", "Sqrt", StringComparison.OrdinalIgnoreCase)
-                rawExpression = rawExpression.Replace("abs", "Abs", StringComparison.OrdinalIgnoreCase)
-                rawExpression = rawExpression.Replace("sin", "Sin", StringComparison.OrdinalIgnoreCase)
-                rawExpression = rawExpression.Replace("cos", "Cos", StringComparison.OrdinalIgnoreCase)
+                rawExpression = Replace(rawExpression, "atan2", "Atan2", Compare:=CompareMethod.Text)
+                rawExpression = Replace(rawExpression, "atan", "Atan", Compare:=CompareMethod.Text)
+                rawExpression = Replace(rawExpression, "sqrt", "Sqrt", Compare:=CompareMethod.Text)
+                rawExpression = Replace(rawExpression, "abs", "Abs", Compare:=CompareMethod.Text)
+                rawExpression = Replace(rawExpression, "sin", "Sin", Compare:=CompareMethod.Text)
+                rawExpression = Replace(rawExpression, "cos", "Cos", Compare:=CompareMethod.Text)
                 ' The word boundaries keep "tan" inside the already-mapped "Atan" and "Atan2" from
                 ' being turned into "ATan".
                 rawExpression = Regex.Replace(rawExpression, "\btan\b", "Tan", RegexOptions.IgnoreCase)
-                rawExpression = rawExpression.Replace("log", "Log", StringComparison.OrdinalIgnoreCase)
+                rawExpression = Replace(rawExpression, "log", "Log", Compare:=CompareMethod.Text)
                 ' -------------------------------------------------
 
                 ' 1. Analisi Strutturale della Formula

@@ -248,7 +248,7 @@ Partial Public Class Form_AI_Analist
                                   ' Invoke runs the chart creation on the UI thread and waits for
                                   ' it, so the reply below is only sent after the chart control
                                   ' exists.
-                                  GeneraGraficiVirtuali(tempVirtualList)
+                                  ApplicaFormuleEGeneraGraficoScottPlot(tempVirtualList)
                               End Sub)
 
                     ' GeneraReportPDF searches observations for this exact text to pair each one
@@ -290,7 +290,7 @@ Partial Public Class Form_AI_Analist
 
                     ' Reset UI
                     TChartAI.Series.Clear()
-                    TChartAI.Header.Text = "Dataset: " & IO.Path.GetFileName(ofd.FileName)
+                    TChartAI.Header.Text = "Dataset: " & System.IO.Path.GetFileName(ofd.FileName)
                     ' Emptying the AI context here means earlier answers about another file cannot
                     ' leak into questions about this one.
                     ConversationHistory.Clear() ' Reset AI Context
@@ -298,7 +298,7 @@ Partial Public Class Form_AI_Analist
                     ' Show Welcome Report in the Report tab
                     Dim htmlReport As String = "<html><body style='font-family: Segoe UI;'>" &
                                                "<h3>📂 Dataset Loaded</h3>" &
-                                               $"<ul><li>File: {IO.Path.GetFileName(ofd.FileName)}</li>" &
+                                               $"<ul><li>File: {System.IO.Path.GetFileName(ofd.FileName)}</li>" &
                                                $"<li>Samples: {CurrentLoggerData.Samples.Count}</li>" &
                                                $"<li>Frequency: {CurrentLoggerData.SamplingRate} Hz</li></ul>" &
                                                "<p>The AI is ready. Ask a question!</p></body></html>"
@@ -398,7 +398,7 @@ Partial Public Class Form_AI_Analist
                     gfx = DrawTextWrapped(gfx, "REPORT DATA ANALISYS AI", fontTitle, XBrushes.DarkBlue, margin, yPos, pageWidth, pageHeight, doc)
                     yPos += 15
                     gfx = DrawTextWrapped(gfx, $"Data Analisi: {DateTime.Now.ToString("g")}", fontText, XBrushes.Black, margin, yPos, pageWidth, pageHeight, doc)
-                    gfx = DrawTextWrapped(gfx, $"Dataset: {IO.Path.GetFileName(DatasetPath)}", fontText, XBrushes.Black, margin, yPos, pageWidth, pageHeight, doc)
+                    gfx = DrawTextWrapped(gfx, $"Dataset: {System.IO.Path.GetFileName(DatasetPath)}", fontText, XBrushes.Black, margin, yPos, pageWidth, pageHeight, doc)
                     If CurrentLoggerData IsNot Nothing Then
                         gfx = DrawTextWrapped(gfx, $"Samples: {CurrentLoggerData.Samples.Count} | Frequency: {CurrentLoggerData.SamplingRate} Hz", fontText, XBrushes.Black, margin, yPos, pageWidth, pageHeight, doc)
                     End If

@@ -366,7 +366,7 @@ Partial Public Class Form_AI_Analist
                 centers(i) = minVal + (i * binSize) + (binSize / 2)
             Next
 
-            For Each val In data
+            For Each val As Double In data
                 Dim binIndex As Integer = Math.Floor((val - minVal) / binSize)
                 ' The maximum value computes to index binsCount (10 gives 5 in the example above),
                 ' so it is clamped into the last bin.

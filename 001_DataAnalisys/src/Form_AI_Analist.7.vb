@@ -46,7 +46,7 @@ Partial Public Class Form_AI_Analist
                 Else
                     ' A 429 waits 1000 ms after the first attempt, 2000 ms after the second, up to
                     ' 5000 ms after the fifth; a sixth one raises.
-                    If response.StatusCode = System.Net.HttpStatusCode.TooManyRequests Then
+                    If response.StatusCode = CType(429, System.Net.HttpStatusCode) Then
                         currentRetry += 1
                         If currentRetry > maxRetries Then
                             Throw New Exception($"API error: Request limit exceeded (429) after several attempts.")

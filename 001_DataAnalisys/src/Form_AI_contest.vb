@@ -422,7 +422,7 @@ Public Class Form_AI_contest
         Try
             ' The output is an array with one object per channel, for example [ { "UserLabel":
             ' "Water Temperature", "Description": "" }, ... ].
-            Dim jsonString As String = JsonConvert.SerializeObject(lista, Formatting.Indented)
+            Dim jsonString As String = JsonConvert.SerializeObject(lista, Newtonsoft.Json.Formatting.Indented)
             My.Settings.InformazioniDiSupportoAI = jsonString
             My.Settings.Save()
             ' The form closes only after Save returns without throwing.

@@ -2,7 +2,6 @@ Option Strict On
 Imports System.Linq
 Imports System.Xml.Serialization
 Imports System.IO
-Imports ScottPlot
 Imports System.Drawing
 
 ''' <summary>

@@ -696,9 +696,4 @@ Partial Public Class Form_graphs
         TChart1.AutoRepaint = True
         TChart1.Refresh() ' Forza il ridisegno del grafico
     End Sub
-    ''' <summary>
-    ''' An auto-property with no initializer, so it stays Nothing until assigned.
-    ''' AdattaLayoutGriglia checks it for Nothing before using it.
-    ''' </summary>
-    Private Property FormsPlot2 As FormsPlot
 End Class

@@ -395,6 +395,7 @@ Partial Public Class Form_graphs
                            ' Creazione della matrice del DataContext (Nome, Descrizione, Dati, Lunghezza)
                            Dim vDataContext = New VirtualChannelDataContext With {
                            .SampleCount = NumeroCampioni,
+                           .Dati = DatiGrezzi,
                            .sampleRange = NumeroCampioni - 1,
                            .Data = vData,
                            .SamplingTime = samplingTime

@@ -265,4 +265,8 @@ Partial Public Class Form_logger
 
     End Sub
 
+    Private Sub updateProgressbar1(percentuale As Integer)
+        ProgressBar1.Value = percentuale
+    End Sub
+
 End Class

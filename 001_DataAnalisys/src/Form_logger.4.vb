@@ -23,12 +23,12 @@ Partial Public Class Form_logger
     ''' gets no signal.
     ''' </summary>
     Public Sub LoadLoggerConfiguration(ByVal filePath As String)
-        If IO.File.Exists(filePath) Then
+        If System.IO.File.Exists(filePath) Then
             ' Deserializza l'XML
             Dim serializer As New XmlSerializer(GetType(LoggerData))
             Dim loggerData As LoggerData
 
-            Using reader As New IO.StreamReader(filePath)
+            Using reader As New System.IO.StreamReader(filePath)
                 ' The whole file is read into LoggerData before any control is touched, so a file
                 ' that fails to deserialize throws here and leaves every field unchanged.
                 loggerData = DirectCast(serializer.Deserialize(reader), LoggerData)
