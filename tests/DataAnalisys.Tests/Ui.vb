@@ -1,0 +1,98 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Runs the program's UI code in tests the way the program runs it: on one UI thread with a message
+''' loop (My.Forms default instances are per thread), answering the modal dialogs the code opens.
+''' Message boxes are recorded in Messages and answered with MessageAnswer; Mono's file dialogs take
+''' the next path of FileAnswers (Nothing, or an empty queue, cancels).
+''' </summary>
+Public Module Ui
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly FileAnswers As New Queue(Of String)
+    Public MessageAnswer As DialogResult = DialogResult.OK
+
+    Private ReadOnly ready As New ManualResetEventSlim()
+    Private uiContext As ApplicationContext
+    Private invoker As Control
+    Private WithEvents dialogTimer As System.Windows.Forms.Timer
+
+    ''' <summary>Runs the action on the UI thread and waits for it; its exceptions reach the test.</summary>
+    Public Sub Run(action As Action)
+        StartUiThread()
+        Dim failure As Exception = Nothing
+        invoker.Invoke(Sub()
+                           Try
+                               action()
+                           Catch ex As Exception
+                               failure = ex
+                           End Try
+                       End Sub)
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Lets the message loop run (async handlers, timers) until the condition holds.</summary>
+    Public Sub Pump(condition As Func(Of Boolean), Optional seconds As Double = 20)
+        Dim watch = Stopwatch.StartNew()
+        Do Until condition()
+            If watch.Elapsed.TotalSeconds > seconds Then Throw New TimeoutException("The UI did not reach the expected state.")
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Lets the message loop run for the given time.</summary>
+    Public Sub Wait(seconds As Double)
+        Dim watch = Stopwatch.StartNew()
+        Pump(Function() watch.Elapsed.TotalSeconds >= seconds, seconds + 5)
+    End Sub
+
+    Private Sub StartUiThread()
+        SyncLock ready
+            If invoker IsNot Nothing Then Return
+            Dim t As New Thread(Sub()
+                                    invoker = New Control()
+                                    invoker.CreateControl()
+                                    dialogTimer = New System.Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
+                                    uiContext = New ApplicationContext()
+                                    ready.Set()
+                                    Application.Run(uiContext)
+                                End Sub)
+            t.SetApartmentState(ApartmentState.STA)
+            t.IsBackground = True
+            t.Start()
+            ready.Wait()
+        End SyncLock
+    End Sub
+
+    Private Sub AnswerDialogs() Handles dialogTimer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Visible Then Continue For
+            Select Case f.GetType().Name
+                Case "MessageBoxForm"
+                    Messages.Add(CStr(Field(f, "msgbox_text")))
+                    f.DialogResult = MessageAnswer
+                Case "DialogForm"
+                    Dim dialog = TryCast(Field(f, "owner"), FileDialog)
+                    If dialog Is Nothing Then Continue For
+                    Dim path As String = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), Nothing)
+                    If path Is Nothing Then
+                        f.DialogResult = DialogResult.Cancel
+                    Else
+                        CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
+                        dialog.GetType().GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                    End If
+            End Select
+        Next
+    End Sub
+
+    Private Function Field(target As Object, name As String) As Object
+        Dim t = target.GetType()
+        Do While t IsNot Nothing
+            Dim fi = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+            If fi IsNot Nothing Then Return fi.GetValue(target)
+            t = t.BaseType
+        Loop
+        Return Nothing
+    End Function
+End Module
