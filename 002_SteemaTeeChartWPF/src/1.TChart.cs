@@ -20,7 +20,6 @@ using Steema.TeeChart.WPF.Drawing;
 using Steema.TeeChart.WPF.Export;
 using Steema.TeeChart.Drawing;
 using System.Drawing.Printing;
-using Steema.TeeChart.WPF.Printing;
 using System.Windows.Input;
 
 #endregion
@@ -37,13 +36,13 @@ namespace Steema.TeeChart.WPF
         bool IChart.DoScrollMod(Axis Sender, double Value, ref double Min, ref double Max)
         {
             // With no handler attached the scroll is allowed and Min and Max are left unchanged.
-            if (ar == null)
+            if (scrollModHandler == null)
                 return true;
 
             // AllowScroll starts as true, so handlers may replace either bound and veto the scroll
             // by clearing it.
             ScrollModEventArgs e = new ScrollModEventArgs(Min, Max, true);
-            ar(Sender, e);
+            scrollModHandler(Sender, e);
             Min = e.Min;
             Max = e.Max;
             return e.AllowScroll;
@@ -52,14 +51,14 @@ namespace Steema.TeeChart.WPF
         void IChart.DoUndoneZoom(object sender, EventArgs e)
         {
             // The event is raised with this control as sender, not the sender passed in.
-            if (af != null)
-				af(this, e);
+            if (undoneZoomHandler != null)
+				undoneZoomHandler(this, e);
         }
 
         void IChart.DoZoomed(object sender, EventArgs e)
         {
-            if (ae != null)
-				ae(this, e);
+            if (zoomedHandler != null)
+				zoomedHandler(this, e);
         }
 
         void IChart.CopyToClipboard(string dataFormat, object data)

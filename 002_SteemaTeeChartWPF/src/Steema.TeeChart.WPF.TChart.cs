@@ -14,8 +14,6 @@ using System.Windows.Controls;
 
 using Steema.TeeChart.WPF.Drawing;
 using Steema.TeeChart.WPF.Export;
-using Steema.TeeChart.WPF.Printing;
-using Steema.TeeChart.WPF.Styles;
 
 using CanvasDrawing = System.Windows.Media.DrawingContext;
 
@@ -30,46 +28,46 @@ namespace Steema.TeeChart.WPF
 
         public event EventHandler Scroll
         {
-            add { CombineEventHandler(ref ad, value); }
-            remove { RemoveEventHandler(ref ad, value); }
+            add { CombineEventHandler(ref scrollHandler, value); }
+            remove { RemoveEventHandler(ref scrollHandler, value); }
         }
 
         // Zoom events
         public event EventHandler Zoomed
         {
-            add { CombineEventHandler(ref ae, value); }
-            remove { RemoveEventHandler(ref ae, value); }
+            add { CombineEventHandler(ref zoomedHandler, value); }
+            remove { RemoveEventHandler(ref zoomedHandler, value); }
         }
 
         public event EventHandler UndoneZoom
         {
-            add { CombineEventHandler(ref af, value); }
-            remove { RemoveEventHandler(ref af, value); }
+            add { CombineEventHandler(ref undoneZoomHandler, value); }
+            remove { RemoveEventHandler(ref undoneZoomHandler, value); }
         }
 
         // Drawing events
         public event PaintChartEventHandler AfterDraw // Called after the whole chart drawing ends
         {
-            add { CombineEventHandler(ref ag, value); }
-            remove { RemoveEventHandler(ref ag, value); }
+            add { CombineEventHandler(ref afterDrawHandler, value); }
+            remove { RemoveEventHandler(ref afterDrawHandler, value); }
         }
 
         public event PaintChartEventHandler BeforeDraw // Called just before chart drawing
         {
-            add { CombineEventHandler(ref ah, value); }
-            remove { RemoveEventHandler(ref ah, value); }
+            add { CombineEventHandler(ref beforeDrawHandler, value); }
+            remove { RemoveEventHandler(ref beforeDrawHandler, value); }
         }
 
         public event PaintChartEventHandler BeforeDrawSeries
         {
-            add { CombineEventHandler(ref ai, value); }
-            remove { RemoveEventHandler(ref ai, value); }
+            add { CombineEventHandler(ref beforeDrawSeriesHandler, value); }
+            remove { RemoveEventHandler(ref beforeDrawSeriesHandler, value); }
         }
 
         public event PaintChartEventHandler BeforeDrawAxes
         {
-            add { CombineEventHandler(ref aj, value); }
-            remove { RemoveEventHandler(ref aj, value); }
+            add { CombineEventHandler(ref beforeDrawAxesHandler, value); }
+            remove { RemoveEventHandler(ref beforeDrawAxesHandler, value); }
         }
 
         /// <summary>

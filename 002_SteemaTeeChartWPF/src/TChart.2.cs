@@ -1,7 +1,7 @@
 /*
- * Part of a WPF chart control that offers a read-only export accessor and public events through
- * which handlers can react to clicks on series marks, edit axis tick label text, and adjust the
- * legend's rectangle, position and text and the axes' chart rectangle before drawing.
+ * Part of a WPF chart control that offers public events through which handlers can react to
+ * clicks on series marks, edit axis tick label text, and adjust the legend's rectangle, position
+ * and text and the axes' chart rectangle before drawing.
  */
 namespace Steema.TeeChart.WPF
 {
@@ -10,12 +10,6 @@ namespace Steema.TeeChart.WPF
    */
 public partial class TChart : System.Windows.Controls.Control, IChart, IControl
 {
-
-	/// <summary>
-	/// Get-only auto-property, so it can be assigned only during construction of this class;
-	/// callers can use the exporter but cannot replace it.
-	/// </summary>
-	public Steema.TeeChart.WPF.Export.Exports Export { get; }
 
 		/**
 		   * @brief Fires when you click (mouse down) a mark in any Series.

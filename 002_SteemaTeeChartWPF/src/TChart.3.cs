@@ -21,25 +21,22 @@ namespace Steema.TeeChart.WPF
         public double Sensitivity { get; set; } = double.NaN;
 
         /// <summary>
-        /// The chart model is created from this control and the given license after jls and jlu
-        /// have run and before jlv runs.
+        /// The chart model is created from this control and the given license after Prepare and
+        /// InitializeConfig have run and before InitializeChart runs.
         /// </summary>
         internal TChart(ILicense grb)
         {
-            jls();
-            jlu();
+            Prepare();
+            InitializeConfig();
 
             this.chart = new TeeChart.Chart(this, grb);
 
-            jlv();
+            InitializeChart();
         }
 
         static TChart()
         {
-            // The static constructor runs once per type and registers Source as a Chart-typed
-            // dependency property with a null default and jlt as its change callback.
-            SourceProperty = System.Windows.DependencyProperty.Register("Source", typeof(Chart), typeof(TChart), new System.Windows.PropertyMetadata(null, new System.Windows.PropertyChangedCallback(jlt)));
-            TeeFileLicenseProvider.jlk = "LICENSE_KEY_PLACEHOLDER";
+            TeeFileLicenseProvider.LicenseFileEnvVariable = "LICENSE_KEY_PLACEHOLDER";
             // Overriding the default style key makes WPF apply the TChart style, whose template is
             // expected to supply the RootElement grid used in OnApplyTemplate.
             System.Windows.FrameworkElement.DefaultStyleKeyProperty.OverrideMetadata(typeof(TChart), new System.Windows.FrameworkPropertyMetadata(typeof(TChart)));
@@ -80,7 +77,7 @@ namespace Steema.TeeChart.WPF
             {
                 // The steps run in a fixed order: panel paint, the before-draw step, an optional
                 // frame counter update, the main drawing, then the after-draw step.
-                chart.DoPanelPaint(SteemaInternal.UtilsWPF.GetRect(rect));
+                chart.DoPanelPaint(UtilsWPF.GetRect(rect));
 
                 chart.OnBeforeDraw();
 
@@ -111,23 +108,23 @@ namespace Steema.TeeChart.WPF
 
         public event ScrollModHandler ScrollMod
         {
-            add { ar = (ScrollModHandler)System.Delegate.Combine(ar, value); }
+            add { scrollModHandler = (ScrollModHandler)System.Delegate.Combine(scrollModHandler, value); }
 
-            remove { ar = (ScrollModHandler)System.Delegate.Remove(ar, value); }
+            remove { scrollModHandler = (ScrollModHandler)System.Delegate.Remove(scrollModHandler, value); }
         }
 
         public event AllowScrollEventHandler AllowScroll
         {
-            add { at = (AllowScrollEventHandler)System.Delegate.Combine(at, value); }
+            add { allowScrollHandler = (AllowScrollEventHandler)System.Delegate.Combine(allowScrollHandler, value); }
 
-            remove { at = (AllowScrollEventHandler)System.Delegate.Remove(at, value); }
+            remove { allowScrollHandler = (AllowScrollEventHandler)System.Delegate.Remove(allowScrollHandler, value); }
         }
         #endregion
 
         #region WPF extend UIElement
         private Grid RootElement { get; set; }
 
-        private System.Windows.Controls.Canvas ChildCanvas { get => au; set => au = value; }
+        private System.Windows.Controls.Canvas ChildCanvas { get => canvas; set => canvas = value; }
 
         protected override Size MeasureOverride(Size constraint)
         {
@@ -269,6 +266,6 @@ namespace Steema.TeeChart.WPF
         /// <summary>
         /// Starts as the unit rectangle from (0,0) to (1,1).
         /// </summary>
-        private System.Windows.Rect _origRect = SteemaInternal.UtilsWPF.FromLTRB(0, 0, 1, 1);
+        private System.Windows.Rect _origRect = UtilsWPF.FromLTRB(0d, 0d, 1d, 1d);
     }
 }

@@ -35,7 +35,7 @@ namespace Steema.TeeChart.WPF
 		/// </summary>
 		public TChart()
 		{
-			jls();
+			Prepare();
 
 			// These registrations write static members of TeeBase, Texts and Utils, so every chart
 			// created later in the process sees the same values.
@@ -93,7 +93,7 @@ namespace Steema.TeeChart.WPF
 			#region Export
 			// Export here is this class's property, so this first access also creates the Exports
 			// instance for this control.
-			Export.jmp(this);
+			Export.SetNewReference(this);
 			#endregion
 
 			// Import is the property too: its first access builds Imports from Chart, and then the
@@ -103,7 +103,7 @@ namespace Steema.TeeChart.WPF
 			chart.Parent.DoSetControlStyle();
 
 			#region Highlight
-			jmc = new Canvas();
+			canvas = new Canvas();
 			#endregion
 
 			// Lets the control take keyboard focus. The WPF Control default would otherwise leave
@@ -113,7 +113,7 @@ namespace Steema.TeeChart.WPF
 			#region Zoom
 			// The Zoom property returns chart.Zoom, so the adorner starts with the chart's current
 			// zoom object.
-			jmb = new ZoomAdorner(this, Zoom);
+			zoomAdorner = new ZoomAdorner(this, Zoom);
 			#endregion
 		}
 
@@ -270,10 +270,10 @@ namespace Steema.TeeChart.WPF
 			}
 			set
 			{
-				// The new Zoom is also handed to jmb, so the chart and the adorner keep referring
-				// to the same zoom object.
+				// The new Zoom is also handed to the zoom adorner, so the chart and the adorner keep
+				// referring to the same zoom object.
 				chart.Zoom = value;
-				jmb.jky = value;
+				zoomAdorner.Zoom = value;
 			}
 		}
 		#endregion

@@ -41,12 +41,12 @@ namespace Steema.TeeChart.WPF
                     Chart.RestoreScales(_scales);
                     // Without manipulation, the engine gets a press only on a double tap, flagged
                     // by the true argument; a single tap sends nothing.
-                    chart.DoMouseDown(true, GetMouseEventArgs(e, this), jly(System.Windows.Input.Keyboard.Modifiers));
+                    chart.DoMouseDown(true, GetMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers));
                 }
             }
             else
             {
-                chart.DoMouseDown(false, GetMouseEventArgs(e, this), jly(System.Windows.Input.Keyboard.Modifiers));
+                chart.DoMouseDown(false, GetMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers));
             }
 
             if (!base.IsManipulationEnabled)
@@ -76,7 +76,7 @@ namespace Steema.TeeChart.WPF
             // The cursor is passed by ref both to the broadcast and to DoMouseMove, so either can
             // replace it before it is mapped back onto the control.
             Steema.TeeChart.Drawing.Cursor cursor = new Steema.TeeChart.Drawing.Cursor(base.Cursor.ToString());
-            chart.BroadcastMouseEvent(MouseEventKinds.Move, GetMouseEventArgs(e, this), jly(System.Windows.Input.Keyboard.Modifiers), ref cursor);
+            chart.BroadcastMouseEvent(MouseEventKinds.Move, GetMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers), ref cursor);
 
             System.Windows.Point pos = e.GetPosition(this);
             chart.DoMouseMove(Utils.Round(pos.X), Utils.Round(pos.Y), ref cursor);
@@ -90,7 +90,7 @@ namespace Steema.TeeChart.WPF
         protected override void OnStylusUp(StylusEventArgs e)
         {
             chart.CancelMouse = false;
-            chart.DoMouseUp(GetMouseEventArgs(e, this), jly(System.Windows.Input.Keyboard.Modifiers));
+            chart.DoMouseUp(GetMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers));
             if (!chart.CancelMouse)
             {
                 base.OnStylusUp(e);
@@ -185,15 +185,11 @@ namespace Steema.TeeChart.WPF
 
         protected override void OnManipulationDelta(System.Windows.Input.ManipulationDeltaEventArgs e)
         {
-            kyu state;
-            state.jmd = e;
-            state.jme = this;
-
             // Inertial deltas, which arrive after the fingers lift, are ignored. Only live finger
-            // movement is passed to jma.
-            if (!state.jmd.IsInertial)
+            // movement is passed to WPFTChart_Manipulating.
+            if (!e.IsInertial)
             {
-                jma(ref state);
+                WPFTChart_Manipulating(this, e);
             }
         }
 
@@ -204,7 +200,7 @@ namespace Steema.TeeChart.WPF
             base.Focus();
             // The button is stored in mouseButton for use after this event.
             mouseButton = e.ChangedButton;
-            chart.DoMouseDown(false, jlx(e, this), jly(System.Windows.Input.Keyboard.Modifiers));
+            chart.DoMouseDown(false, CreateMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers));
             // Capturing the mouse keeps move and release events coming to the chart even when the
             // pointer leaves the control during a drag.
             System.Windows.Input.Mouse.Capture(this);
@@ -254,7 +250,7 @@ namespace Steema.TeeChart.WPF
             chart.CancelMouse = false;
 
             Steema.TeeChart.Drawing.Cursor cursor = new Steema.TeeChart.Drawing.Cursor(base.Cursor.ToString());
-            chart.BroadcastMouseEvent(MouseEventKinds.Wheel, GetMouseEventArgs(e, this), jly(System.Windows.Input.Keyboard.Modifiers), ref cursor);
+            chart.BroadcastMouseEvent(MouseEventKinds.Wheel, GetMouseEventArgs(e, this), ConvertModifierKeys(System.Windows.Input.Keyboard.Modifiers), ref cursor);
             base.Cursor = UtilsWPF.GetCursor(cursor.CursorType);
 
             // Only the broadcast runs before this check, so the engine's listeners decide whether
@@ -337,39 +333,39 @@ namespace Steema.TeeChart.WPF
 
         void IChart.DoAdornerUpdate(ref bool grb, AdornerType grc)
         {
-            // grb is a by-ref flag owned by the caller. The first call attaches jmb to the adorner
+            // grb is a by-ref flag owned by the caller. The first call attaches zoomAdorner to the adorner
             // layer for ZoomMagnify, then sets the flag so later calls skip the attach. For other
             // adorner types, the flag is set without attaching anything.
             if (!grb)
             {
                 if (grc == AdornerType.ZoomMagnify)
                 {
-                    ModifyAdornerLayer(true, this.jmb);
+                    ModifyAdornerLayer(true, this.zoomAdorner);
                 }
                 grb = true;
             }
 
-            // Every ZoomMagnify call refreshes jmb, including the one that just attached it.
+            // Every ZoomMagnify call refreshes zoomAdorner, including the one that just attached it.
             if (grc == AdornerType.ZoomMagnify)
             {
-                this.jmb.DoUpdate();
+                this.zoomAdorner.DoUpdate();
             }
         }
 
         bool IChart.CheckClickSeries()
         {
             // These three checks report only whether ak, al and am are non-null.
-            return ak != null;
+            return ClickSeries != null;
         }
 
         bool IChart.CheckGetAxisLabelAssigned()
         {
-            return al != null;
+            return GetAxisLabel != null;
         }
 
         bool IChart.CheckGetNextAxisLabelAssigned()
         {
-            return am != null;
+            return GetNextAxisLabel != null;
         }
 
         #endregion

@@ -15,9 +15,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Media;
-using Steema.TeeChart.WPF.Printer;
 using Steema.TeeChart.WPF.Export;
-using Steema.TeeChart.WPF.Tools;
 
 namespace Steema.TeeChart.WPF
 {
@@ -35,14 +33,14 @@ namespace Steema.TeeChart.WPF
         {
             if (b)
             {
-                if (this.al != null)
-                    foreach (Delegate del in this.al.GetInvocationList())
+                if (this.GetAxisLabel != null)
+                    foreach (Delegate del in this.GetAxisLabel.GetInvocationList())
                         if (del.Method == handler.Method)
                             return;
                 this.GetAxisLabel += handler;
             }
             else
-                if (this.al != null)
+                if (this.GetAxisLabel != null)
                     this.GetAxisLabel -= handler;
         }
 
@@ -63,10 +61,10 @@ namespace Steema.TeeChart.WPF
 		void IChart.CheckTitle(
 			Title title, Steema.TeeChart.Drawing.MouseEventArgs e, Steema.TeeChart.Drawing.Keys k)
 		{
-			if (this.ab != null)
+			if (this.clickTitle != null)
 			{
 				this.chart.CancelMouse = true;
-				this.ab(title, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
+				this.clickTitle(title, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
 				this.chart.IClicked = this.chart.CancelMouse;
 			}
 
@@ -106,6 +104,18 @@ namespace Steema.TeeChart.WPF
 
 			this.chart = value;
 			this.FillDefaultIChartDefaultValues();
+		}
+
+		/// <summary>
+		/// Gives a chart set from outside what InitializeChart gives the control's own one, where
+		/// it lacks it: a WPF canvas, and this control as its host.
+		/// </summary>
+		private void FillDefaultIChartDefaultValues()
+		{
+			if (this.chart.Graphics3D == null)
+				this.chart.Graphics3D = new Drawing.Graphics3DWPF(this.chart);
+			if (this.chart.Parent == null)
+				this.chart.Parent = this;
 		}
 
 		public void Invalidate()
@@ -160,8 +170,8 @@ namespace Steema.TeeChart.WPF
 		void IChart.DoAfterDraw()
 		{
 			this.Chart.Graphics3D.DisposeObj();
-			if (this.ag != null)
-				this.ag(this, this.chart.Graphics3D);
+			if (this.afterDrawHandler != null)
+				this.afterDrawHandler(this, this.chart.Graphics3D);
 		}
 
 		bool IChart.DoAllowScroll(
@@ -170,10 +180,10 @@ namespace Steema.TeeChart.WPF
 			// Without a handler, scrolling is allowed and max and nextMax keep their values. With
 			// one, e.Min is copied to max and e.Max to nextMax, and e.AllowScroll, which starts as
 			// true, becomes the result.
-			if (this.at == null)
+			if (this.allowScrollHandler == null)
 				return true;
 			AllowScrollEventArgs e = new AllowScrollEventArgs(max, nextMax, true);
-			this.at(ax, e);
+			this.allowScrollHandler(ax, e);
 			max = e.Min;
 			nextMax = e.Max;
 			return e.AllowScroll;
@@ -182,31 +192,31 @@ namespace Steema.TeeChart.WPF
 		void IChart.DoBeforeDraw()
 		{
 			this.Chart.Graphics3D.DisposeObj();
-			if (this.ah != null)
-				this.ah(this, this.chart.Graphics3D);
+			if (this.beforeDrawHandler != null)
+				this.beforeDrawHandler(this, this.chart.Graphics3D);
 		}
 
 		void IChart.DoBeforeDrawAxes()
 		{
 			this.Chart.Graphics3D.DisposeObj();
-			if (this.aj != null)
-				this.aj(this, this.chart.Graphics3D);
+			if (this.beforeDrawAxesHandler != null)
+				this.beforeDrawAxesHandler(this, this.chart.Graphics3D);
 		}
 
 		void IChart.DoBeforeDrawSeries()
 		{
 			this.Chart.Graphics3D.DisposeObj();
-			if (this.ai != null)
-				this.ai(this, this.chart.Graphics3D);
+			if (this.beforeDrawSeriesHandler != null)
+				this.beforeDrawSeriesHandler(this, this.chart.Graphics3D);
 		}
 
 		void IChart.CheckBackground(
 			object sender, Steema.TeeChart.Drawing.MouseEventArgs e)
 		{
-			if (this.aa != null)
+			if (this.clickBackground != null)
 			{
 				this.chart.CancelMouse = true;
-				this.aa(sender, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
+				this.clickBackground(sender, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
 				this.chart.IClicked = this.chart.CancelMouse;
 			}
 		}
@@ -217,19 +227,19 @@ namespace Steema.TeeChart.WPF
 		/// </summary>
 		void IChart.DoClickAxis(Axis ax, Steema.TeeChart.Drawing.MouseEventArgs e)
 		{
-			if (this.w != null)
+			if (this.clickAxis != null)
 			{
 				this.chart.CancelMouse = true;
-				this.w(ax, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
+				this.clickAxis(ax, new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
 			}
 		}
 
 		void IChart.DoClickLegend(object itemSeries, Steema.TeeChart.Drawing.MouseEventArgs e)
 		{
-			if (this.ac != null)
+			if (this.clickLegend != null)
 			{
 				this.chart.CancelMouse = true;
-				this.ac(itemSeries, 
+				this.clickLegend(itemSeries, 
 					new System.Windows.Input.MouseEventArgs(Mouse.PrimaryDevice, Environment.TickCount));
 			}
 		}
@@ -239,8 +249,8 @@ namespace Steema.TeeChart.WPF
 			Steema.TeeChart.Drawing.MouseEventArgs e)
 		{
 			// Passes the engine's own event args through and leaves CancelMouse untouched.
-			if (this.ak != null)
-				this.ak(sender, s, valueIndex, e);
+			if (this.ClickSeries != null)
+				this.ClickSeries(sender, s, valueIndex, e);
 		}
 
 		/// <summary>
@@ -249,10 +259,10 @@ namespace Steema.TeeChart.WPF
 		/// </summary>
 		void IChart.DoGetAxesChartRect(object sender, ref System.Drawing.Rectangle r)
 		{
-			if (this.aq != null)
+			if (this.GetAxesChartRect != null)
 			{
 				GetAxesChartRectEventArgs e = new GetAxesChartRectEventArgs(r);
-				this.aq(sender, e);
+				this.GetAxesChartRect(sender, e);
 				r = e.AxesChartRect;
 				this.Chart.ReCalcAxesElements(r);
 			}
@@ -266,7 +276,7 @@ namespace Steema.TeeChart.WPF
 			// The handler list is copied to a local before the null test, so the call uses the
 			// list that was tested. The args are built even without a handler, and label is always
 			// reassigned from e.LabelText.
-			GetAxisLabelEventHandler h = this.al;
+			GetAxisLabelEventHandler h = this.GetAxisLabel;
 			if (h != null)
 				h(sender, e);
 			label = e.LabelText;
@@ -277,10 +287,10 @@ namespace Steema.TeeChart.WPF
 		{
 			// With a handler attached, the values it returns overwrite the ref parameters; without
 			// one they stay as passed. The handler's XColor becomes textColor.
-			if (this.ao != null)
+			if (this.GetLegendPos != null)
 			{
 				GetLegendPosEventArgs e = new GetLegendPosEventArgs(legendIndex, x, y, textColor);
-				this.ao(sender, e);
+				this.GetLegendPos(sender, e);
 				x = e.X;
 				y = e.Y;
 				textColor = e.XColor;
@@ -291,10 +301,10 @@ namespace Steema.TeeChart.WPF
 		void IChart.DoGetLegendRectangle(
 			object sender, ref System.Drawing.Rectangle r)
 		{
-			if (this.an != null)
+			if (this.GetLegendRect != null)
 			{
 				GetLegendRectEventArgs e = new GetLegendRectEventArgs(r);
-				this.an(sender, e);
+				this.GetLegendRect(sender, e);
 				r = e.Rectangle;
 			}
 		}
@@ -313,10 +323,10 @@ namespace Steema.TeeChart.WPF
 
 		void IChart.DoGetLegendText(object sender, LegendStyles legendStyle, int index, ref string text)
 		{
-			if (this.ap != null)
+			if (this.GetLegendText != null)
 			{
 				GetLegendTextEventArgs e = new GetLegendTextEventArgs(legendStyle, index, text);
-				this.ap(sender, e);
+				this.GetLegendText(sender, e);
 				text = e.Text;
 			}
 		}
@@ -325,11 +335,11 @@ namespace Steema.TeeChart.WPF
 			object ss, int valueIndex, ref double d, ref bool b)
 		{
 			// Copies the handler's LabelValue into d and its Stop into b.
-			if (this.am != null)
+			if (this.GetNextAxisLabel != null)
 			{
 				GetNextAxisLabelEventArgs e = new
 					GetNextAxisLabelEventArgs(valueIndex, d, b);
-				this.am(ss, e);
+				this.GetNextAxisLabel(ss, e);
 				d = e.LabelValue;
 				b = e.Stop;
 			}
@@ -340,8 +350,8 @@ namespace Steema.TeeChart.WPF
 		/// </summary>
 		void IChart.DoScroll(object sender, EventArgs e)
 		{
-			if (this.ad != null)
-				this.ad(sender, e);
+			if (this.scrollHandler != null)
+				this.scrollHandler(sender, e);
 		}
 	}
 }

@@ -21,7 +21,6 @@ using System.Windows.Media;
 using System.Windows.Media.Imaging;
 using System.Windows.Threading;
 using System.ComponentModel;
-using Steema.TeeChart.WPF.Properties;
 using Steema.TeeChart.Import;
 
 namespace Steema.TeeChart.WPF

@@ -272,7 +272,7 @@ namespace Steema.TeeChart.WPF
         /// <returns>
         ///    The converted System.Windows.Media.Color structure.
         /// </returns>
-        public static System.Windows.Media.Color GetColor(System.Drawing.Color color)
+        public static System.Windows.Media.Color GetColor(this System.Drawing.Color color)
         {
             // Channels are copied byte for byte, so nothing is lost in either direction, and a
             // colour taken through both GetColor overloads keeps its ARGB values.
@@ -289,7 +289,7 @@ namespace Steema.TeeChart.WPF
         /// <returns>
         ///    The converted System.Drawing.Color structure.
         /// </returns>
-        public static System.Drawing.Color GetColor(System.Windows.Media.Color color)
+        public static System.Drawing.Color GetColor(this System.Windows.Media.Color color)
         {
             // System.Drawing.Color.FromArgb yields an unnamed colour, and System.Drawing.Color
             // equality also compares names, so the result for Colors.Red does not equal

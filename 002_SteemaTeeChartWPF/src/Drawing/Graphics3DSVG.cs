@@ -22,7 +22,7 @@ using System.Windows.Media.Imaging;
 using Steema.TeeChart.Tools;
 using Colour = System.Windows.Media.Color;
 using Steema.TeeChart.Animations;
-using Steema.TeeChart.WPF.Export.SVGFormat;
+using static Steema.TeeChart.WPF.Export.SVGFormat;
 
 namespace Steema.TeeChart.WPF.Drawing
 {
@@ -65,6 +65,21 @@ namespace Steema.TeeChart.WPF.Drawing
 
         bool _AntiAliasing = false;
 
+        public Graphics3DSVG(Stream stream, TChart c) : this(stream, c, false)
+        {
+        }
+
+        /// <summary>
+        /// Writes the SVG document to stream when ShowImage runs; enhanced adds the HTML legend.
+        /// </summary>
+        public Graphics3DSVG(Stream stream, TChart c, bool enhanced) : base(c.Chart)
+        {
+            _stream = stream;
+            _nsSVG = "http://www.w3.org/2000/svg";
+            _seriesCollection = new List<string>();
+            Enhanced = new EnhancedSVGFormat(enhanced);
+            SetCanvasType();
+        }
 
 
         private void SetCanvasType()
@@ -506,7 +521,7 @@ namespace Steema.TeeChart.WPF.Drawing
 
                 // Entity names joined in stack order: open entities "A" then "B" give class "A_B".
                 // The tooltip pass splits this value on '_' again.
-                svga.Add(new XAttribute("class", string.Join('_', _seriesCollection)));
+                svga.Add(new XAttribute("class", string.Join("_", _seriesCollection)));
             }
 
             //strokeLineCap
@@ -665,7 +680,7 @@ namespace Steema.TeeChart.WPF.Drawing
             AddFontStyle(svga);
 
             if (_seriesCollection.Any())
-                svga.Add(new XAttribute("label", string.Join('_', _seriesCollection)));
+                svga.Add(new XAttribute("label", string.Join("_", _seriesCollection)));
 
             return new XElement(_nsSVG + "aText", svga, text);
         }

@@ -4,7 +4,6 @@
  * through the shell, and the window's cursor turns to a hand while over the label and back to an
  * arrow on leaving.
  */
-using Steema.TeeChart.WPF.Styles;
 using System;
 using System.ComponentModel;
 using System.Diagnostics;
@@ -23,7 +22,7 @@ namespace Steema.TeeChart.WPF.Editors
         {
             InitializeComponent();
 
-            image1.Source = UtilsWPF.GetImage("Images.teechart.png");
+            image1.Source = UtilsWPF.GetIcon("Images.teechart.png");
             labelLink.MouseDown += (s, e) =>
             {
                 if (e.LeftButton == System.Windows.Input.MouseButtonState.Pressed)

@@ -8,7 +8,6 @@
  */
 using Steema.TeeChart.Export;
 using Steema.TeeChart.Tools;
-using Steema.TeeChart.WPF.Tools;
 using System.Windows;
 using System.Windows.Threading;
 using Point = System.Windows.Point;

@@ -12,8 +12,6 @@ using System.Windows.Controls;
 using System.Windows.Media;
 using System.Windows.Media.Imaging;
 using Steema.TeeChart.WPF.Drawing;
-using Steema.TeeChart.WPF.Tools;
-using Steema.TeeChart.WPF.Drawing.Shapes;
 using Steema.TeeChart.Styles;
 
 namespace Steema.TeeChart.WPF.Export
@@ -22,6 +20,11 @@ namespace Steema.TeeChart.WPF.Export
     {
         #region Private Methods
         internal TChart _chart;
+
+        /// <summary>
+        /// The chart this format exports.
+        /// </summary>
+        protected TChart Chart => _chart;
         /// <summary>
         /// Zero means unset. The Width and Height getters fill these from the chart on first read.
         /// </summary>
