@@ -38,7 +38,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the Allow dependency property.
 		/// </summary>
         public static readonly System.Windows.DependencyProperty AllowProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.ScrollModes", typeof(Steema.TeeChart.ScrollModes), typeof(Scroll),
+			= System.Windows.DependencyProperty.Register("Allow", typeof(Steema.TeeChart.ScrollModes), typeof(Scroll),
 				new System.Windows.PropertyMetadata (Steema.TeeChart.ScrollModes.Both, OnAllowChanged));
 
 		/// <summary>
@@ -71,7 +71,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the InsideBounds dependency property.
 		/// </summary>
         public static readonly System.Windows.DependencyProperty InsideBoundsProperty
-			= System.Windows.DependencyProperty.Register("System.Boolean", typeof(bool), typeof(Scroll),
+			= System.Windows.DependencyProperty.Register("InsideBounds", typeof(bool), typeof(Scroll),
 				new System.Windows.PropertyMetadata(false, OnInsideBoundsChanged));
 
 		/// <summary>
@@ -106,7 +106,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the MouseButton dependency property.
 		/// </summary>
         public static readonly System.Windows.DependencyProperty MouseButtonProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.Drawing.MouseButtons", typeof(Steema.TeeChart.Drawing.MouseButtons), typeof(Scroll),
+			= System.Windows.DependencyProperty.Register("MouseButton", typeof(Steema.TeeChart.Drawing.MouseButtons), typeof(Scroll),
 				new System.Windows.PropertyMetadata(Steema.TeeChart.Drawing.MouseButtons.Right, OnMouseButtonChanged));
 
 		/// <summary>

@@ -139,9 +139,9 @@ namespace TeeChart.Xaml.WPF
             Title title = ((Title)e.NewValue);
 			// The engine object is attached to the inner chart only when it has no chart yet, so
 			// an object already bound to a chart keeps that binding.
-			if (title._Title.Chart == null)
-				title._Title.Chart = _Chart.Chart;
-            _Chart.Header = title._Title;
+			if (title.ChartHeader.Chart == null)
+				title.ChartHeader.Chart = _Chart.Chart;
+            _Chart.Header = title.ChartHeader;
         }
         
         /// <summary>
@@ -165,10 +165,10 @@ namespace TeeChart.Xaml.WPF
         private void OnLegendChanged(DependencyPropertyChangedEventArgs e)
         {
             Legend legend = ((Legend)e.NewValue);
-			if (legend._Legend.Chart == null)
-				legend._Legend.Chart = _Chart.Chart;
+			if (legend.TeeLegend.Chart == null)
+				legend.TeeLegend.Chart = _Chart.Chart;
             // The old legend is not detached; the inner chart simply takes the new engine object.
-            _Chart.Legend = legend._Legend;
+            _Chart.Legend = legend.TeeLegend;
         }
 
         /// <summary>
@@ -189,9 +189,9 @@ namespace TeeChart.Xaml.WPF
         private void OnPanelChanged(DependencyPropertyChangedEventArgs e)
         {
             Panel panel = ((Panel)e.NewValue);
-			if (panel._Panel.Chart == null)
-				panel._Panel.Chart = _Chart.Chart;
-            _Chart.Panel = panel._Panel;
+			if (panel.TeePanel.Chart == null)
+				panel.TeePanel.Chart = _Chart.Chart;
+            _Chart.Panel = panel.TeePanel;
         }
 
         /// <summary>
@@ -212,13 +212,13 @@ namespace TeeChart.Xaml.WPF
         private void OnLeftAxisChanged(DependencyPropertyChangedEventArgs e)
         {
             LeftAxis leftAxis = (LeftAxis)e.NewValue;
-            if (leftAxis._LeftAxis.Chart == null)
-                leftAxis._LeftAxis.Chart = _Chart.Chart;
+            if (leftAxis.TeeAxis.Chart == null)
+                leftAxis.TeeAxis.Chart = _Chart.Chart;
 
             // Replacing the axis object leaves existing series pointing at the previous axis, so
             // the loop below repoints only the series assigned to the left axis; series on the
             // right axis keep theirs.
-            _Chart.Axes.Left = leftAxis._LeftAxis;
+            _Chart.Axes.Left = leftAxis.TeeAxis;
 
             foreach (Steema.TeeChart.Styles.Series ser in _Chart.Series.Where(ser => ser.VertAxis == VerticalAxis.Left))
             {
@@ -244,12 +244,12 @@ namespace TeeChart.Xaml.WPF
         private void OnBottomAxisChanged(DependencyPropertyChangedEventArgs e)
         {
             BottomAxis bottomAxis = (BottomAxis)e.NewValue;
-            if (bottomAxis._BottomAxis.Chart == null)
-                bottomAxis._BottomAxis.Chart = _Chart.Chart;
+            if (bottomAxis.TeeAxis.Chart == null)
+                bottomAxis.TeeAxis.Chart = _Chart.Chart;
 
             // Same repointing as for the left axis, limited to series whose horizontal axis is
             // Bottom.
-            _Chart.Axes.Bottom = bottomAxis._BottomAxis;
+            _Chart.Axes.Bottom = bottomAxis.TeeAxis;
 
             foreach (Steema.TeeChart.Styles.Series ser in _Chart.Series.Where(ser => ser.HorizAxis == HorizontalAxis.Bottom))
             {
@@ -275,11 +275,11 @@ namespace TeeChart.Xaml.WPF
         private void OnTopAxisChanged(DependencyPropertyChangedEventArgs e)
         {
             TopAxis topAxis = (TopAxis)e.NewValue;
-            if (topAxis._TopAxis.Chart == null)
-                topAxis._TopAxis.Chart = _Chart.Chart;
+            if (topAxis.TeeAxis.Chart == null)
+                topAxis.TeeAxis.Chart = _Chart.Chart;
 
             // Same repointing, limited to series whose horizontal axis is Top.
-            _Chart.Axes.Top = topAxis._TopAxis;
+            _Chart.Axes.Top = topAxis.TeeAxis;
 
             foreach (Steema.TeeChart.Styles.Series ser in _Chart.Series.Where(ser => ser.HorizAxis == HorizontalAxis.Top))
             {
@@ -305,11 +305,11 @@ namespace TeeChart.Xaml.WPF
         private void OnRightAxisChanged(DependencyPropertyChangedEventArgs e)
         {
             RightAxis rightAxis = (RightAxis)e.NewValue;
-            if (rightAxis._RightAxis.Chart == null)
-                rightAxis._RightAxis.Chart = _Chart.Chart;
+            if (rightAxis.TeeAxis.Chart == null)
+                rightAxis.TeeAxis.Chart = _Chart.Chart;
 
             // Same repointing, limited to series whose vertical axis is Right.
-            _Chart.Axes.Right = rightAxis._RightAxis;
+            _Chart.Axes.Right = rightAxis.TeeAxis;
 
             foreach (Steema.TeeChart.Styles.Series ser in _Chart.Series.Where(ser => ser.VertAxis == VerticalAxis.Right))
             {
@@ -335,10 +335,10 @@ namespace TeeChart.Xaml.WPF
         private void OnScrollChanged(DependencyPropertyChangedEventArgs e)
         {
             Scroll scroll = ((Scroll)e.NewValue);
-			if (scroll._Scroll.Chart == null)
-				scroll._Scroll.Chart = _Chart.Chart;
+			if (scroll.ChartScroll.Chart == null)
+				scroll.ChartScroll.Chart = _Chart.Chart;
             // The Scroll wrapper maps onto the inner chart's Panning setting.
-            _Chart.Panning = scroll._Scroll;
+            _Chart.Panning = scroll.ChartScroll;
         }
 
         /// <summary>
@@ -359,9 +359,9 @@ namespace TeeChart.Xaml.WPF
         private void OnZoomChanged(DependencyPropertyChangedEventArgs e)
         {
             Zoom zoom = ((Zoom)e.NewValue);
-			if (zoom._Zoom.Chart == null)
-				zoom._Zoom.Chart = _Chart.Chart;
-            _Chart.Zoom = zoom._Zoom;
+			if (zoom.ChartZoom.Chart == null)
+				zoom.ChartZoom.Chart = _Chart.Chart;
+            _Chart.Zoom = zoom.ChartZoom;
         }
 
         /// <summary>
@@ -428,10 +428,10 @@ namespace TeeChart.Xaml.WPF
             foreach (TeeChart.Xaml.WPF.Series.Series series in range)
             {
                 // Checks for doubles
-                if (col.IndexOf(series._Series) != -1)
+                if (col.IndexOf(series.Chart) != -1)
                     throw new InvalidOperationException("You are trying to add the same item more than once.");
 
-                col.Add(series._Series);
+                col.Add(series.Chart);
                 // SetLabelsOrder runs only after the series belongs to the collection and before
                 // it is moved into place.
                 series.SetLabelsOrder();
@@ -440,7 +440,7 @@ namespace TeeChart.Xaml.WPF
                 // should go before existing series.
                 if (pos < col.Count - 1)
                 {
-                    col.MoveTo(series._Series, pos);
+                    col.MoveTo(series.Chart, pos);
                 }
                 pos++;
 
@@ -453,10 +453,10 @@ namespace TeeChart.Xaml.WPF
         {
             foreach (TeeChart.Xaml.WPF.Series.Series series in range)
             {
-                _Chart.Series.Remove(series._Series);
+                _Chart.Series.Remove(series.Chart);
                 // The engine series is detached from the chart after leaving the collection, so it
                 // no longer refers to this chart.
-                series._Series.Chart = null;
+                series.Chart.Chart = null;
                 logicalChildren.Remove(series);
                 RemoveLogicalChild(series);
             }
@@ -487,17 +487,17 @@ namespace TeeChart.Xaml.WPF
                 throw new InvalidOperationException("Replacing ranges is not supported.");
 
             // Checks for doubles
-            if (col.IndexOf(newValue._Series) != -1)
+            if (col.IndexOf(newValue.Chart) != -1)
                 throw new InvalidOperationException("You are trying to add the same item more than once.");
 
             RemoveLogicalChild(originalValue);
             logicalChildren.Remove(originalValue);
 
             col.RemoveAt(index);
-            col.Add(newValue._Series);
+            col.Add(newValue.Chart);
 
             newValue.SetLabelsOrder();
-            col.MoveTo(newValue._Series, index);
+            col.MoveTo(newValue.Chart, index);
             AddLogicalChild(newValue);
             // The wrapper is appended to logicalChildren rather than placed at the old slot, so
             // logical order can differ from series order after a replace.

@@ -25,7 +25,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the Text dependency property.
 		/// </summary>
 		public static readonly DependencyProperty TextProperty
-			= DependencyProperty.Register("System.String", typeof(string), typeof(Title), new PropertyMetadata("", OnTextChanged));
+			= DependencyProperty.Register("Text", typeof(string), typeof(Title), new PropertyMetadata("", OnTextChanged));
 
 		/// <summary>
 		/// Gets or sets the text of the Title.
@@ -61,7 +61,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the Visible dependency property.
 		/// </summary>
 		public static readonly DependencyProperty VisibleProperty
-			= DependencyProperty.Register("System.Boolean", typeof(bool), typeof(Title), new PropertyMetadata(true, OnVisibleChanged));
+			= DependencyProperty.Register("Visible", typeof(bool), typeof(Title), new PropertyMetadata(true, OnVisibleChanged));
 
 		/// <summary>
 		/// Gets or sets the visibility of the Title.

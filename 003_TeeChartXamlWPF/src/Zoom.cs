@@ -19,7 +19,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the MouseButton dependency property.
 		/// </summary>
 		public static readonly System.Windows.DependencyProperty MouseButtonProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.Drawing.MouseButtons", typeof(Steema.TeeChart.Drawing.MouseButtons), typeof(Zoom),
+			= System.Windows.DependencyProperty.Register("MouseButton", typeof(Steema.TeeChart.Drawing.MouseButtons), typeof(Zoom),
 				new System.Windows.PropertyMetadata(Steema.TeeChart.Drawing.MouseButtons.Left, OnMouseButtonChanged));
 
 		/// <summary>
@@ -77,7 +77,7 @@ namespace TeeChart.Xaml.WPF
 		/// Identifies the Direction dependency property.
 		/// </summary>
 		public static readonly System.Windows.DependencyProperty DirectionProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.ZoomDirections", typeof(Steema.TeeChart.ZoomDirections), typeof(Zoom),
+			= System.Windows.DependencyProperty.Register("Direction", typeof(Steema.TeeChart.ZoomDirections), typeof(Zoom),
 				new System.Windows.PropertyMetadata(Steema.TeeChart.ZoomDirections.Both, OnDirectionChanged));
 
 		/// <summary>
@@ -148,12 +148,12 @@ namespace TeeChart.Xaml.WPF
 		{
 			// A cleared or non-brush Stroke becomes a null brush through the as cast, and that
 			// null is still passed into the pen.
-			this.ChartZoom.Pen = (Steema.TeeChart.Drawing.IChartPen)WpfConverter.ToChartPen (this.CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), this.ChartZoom.Chart);
+			this.ChartZoom.Pen = (Steema.TeeChart.Drawing.IChartPen)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (this.CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), this.ChartZoom.Chart);
 		}
 
 		void OnFillChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			this.ChartZoom.Brush=(Steema.TeeChart.Drawing.IChartBrush)WpfConverter.ToChartBrush (eventArgs.NewValue as System.Windows.Media.Brush, this.ChartZoom.Chart);
+			this.ChartZoom.Brush=(Steema.TeeChart.Drawing.IChartBrush)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (eventArgs.NewValue as System.Windows.Media.Brush, this.ChartZoom.Chart);
 		}
 
 	}

@@ -1,7 +1,7 @@
 /*
  * Declares a bar series in markup and forwards its look to the engine Bar that CreateSeries
  * supplies. BarStyle and BarRound are dependency properties whose static callbacks cast
- * InnerSeries to the engine Bar and set the matching value. BarRound also invalidates the series
+ * Chart to the engine Bar and set the matching value. BarRound also invalidates the series
  * so the new rounding redraws. As a Shape the element also takes Fill and Stroke, which
  * OnPropertyChanged converts into the series brush and the bar outline pen.
  */
@@ -21,17 +21,17 @@ namespace TeeChart.Xaml.WPF.Series
 		/// Identifies the BarStyle dependency property.
 		/// </summary>
 		public static readonly System.Windows.DependencyProperty BarStyleProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.Styles.BarStyles", typeof(Steema.TeeChart.Styles.BarStyles), typeof(Bar),
+			= System.Windows.DependencyProperty.Register("BarStyle", typeof(Steema.TeeChart.Styles.BarStyles), typeof(Bar),
 				new System.Windows.PropertyMetadata (Steema.TeeChart.Styles.BarStyles.Rectangle, OnBarStyleChanged));
 
 		/// <summary>
-		/// The cast assumes InnerSeries is the engine Bar returned by CreateSeries; any other
+		/// The cast assumes Chart is the engine Bar returned by CreateSeries; any other
 		/// series type throws InvalidCastException. Unlike BarRound, this path does not invalidate
 		/// the series.
 		/// </summary>
 		static void OnBarStyleChanged (System.Windows.DependencyObject _, System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			((Steema.TeeChart.Styles.Bar)((Bar)_).InnerSeries).BarStyle=(Steema.TeeChart.Styles.BarStyles)eventArgs.NewValue;
+			((Steema.TeeChart.Styles.Bar)((Bar)_).Chart).BarStyle=(Steema.TeeChart.Styles.BarStyles)eventArgs.NewValue;
 		}
 
 		/// <summary>
@@ -55,15 +55,15 @@ namespace TeeChart.Xaml.WPF.Series
 		/// Identifies the BarRound dependency property.
 		/// </summary>
 		public static readonly System.Windows.DependencyProperty BarRoundProperty
-			= System.Windows.DependencyProperty.Register("Steema.TeeChart.Styles.BarRounding", typeof(Steema.TeeChart.Styles.BarRounding), typeof(Bar),
+			= System.Windows.DependencyProperty.Register("BarRound", typeof(Steema.TeeChart.Styles.BarRounding), typeof(Bar),
 				new System.Windows.PropertyMetadata(Steema.TeeChart.Styles.BarRounding.Both, OnBarRoundChanged));
 
 		static void OnBarRoundChanged (System.Windows.DependencyObject _, System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			// Both casts reach the same InnerSeries object, so the Invalidate on bar applies to
+			// Both casts reach the same Chart object, so the Invalidate on bar applies to
 			// the series just updated and asks for a redraw with the new rounding.
-			var bar=(Steema.TeeChart.Styles.Bar)((Bar)_).InnerSeries;
-			((Steema.TeeChart.Styles.Bar)((Bar)_).InnerSeries).BarRound=(Steema.TeeChart.Styles.BarRounding)eventArgs.NewValue;
+			var bar=(Steema.TeeChart.Styles.Bar)((Bar)_).Chart;
+			((Steema.TeeChart.Styles.Bar)((Bar)_).Chart).BarRound=(Steema.TeeChart.Styles.BarRounding)eventArgs.NewValue;
 
 			bar.Invalidate();
 		}
@@ -134,12 +134,12 @@ namespace TeeChart.Xaml.WPF.Series
 		/// </summary>
 		void OnStrokeChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			((Steema.TeeChart.Styles.CustomBar)((Steema.TeeChart.Styles.Bar)InnerSeries)).Pen=(Steema.TeeChart.Drawing.IChartPen)WpfConverter.ToChartPen (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), InnerSeries.Chart);
+			((Steema.TeeChart.Styles.CustomBar)((Steema.TeeChart.Styles.Bar)Chart)).Pen=(Steema.TeeChart.Drawing.IChartPen)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), Chart.Chart);
 		}
 
 		void OnFillChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			InnerSeries.Brush=(Steema.TeeChart.Drawing.IChartBrush)WpfConverter.ToChartBrush (eventArgs.NewValue as System.Windows.Media.Brush, InnerSeries.Chart);
+			Chart.Brush=(Steema.TeeChart.Drawing.IChartBrush)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (eventArgs.NewValue as System.Windows.Media.Brush, Chart.Chart);
 		}
 
 		/// <summary>

@@ -65,17 +65,17 @@ namespace TeeChart.Xaml.WPF.Series
 		}
 
 		/// <summary>
-		/// Stroke maps to LinePen on the BaseLine view. The cast assumes InnerSeries is the engine
+		/// Stroke maps to LinePen on the BaseLine view. The cast assumes Chart is the engine
 		/// Line from CreateSeries and throws InvalidCastException otherwise.
 		/// </summary>
 		void OnStrokeChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			((Steema.TeeChart.Styles.BaseLine)((Steema.TeeChart.Styles.Line)InnerSeries)).LinePen=(Steema.TeeChart.Drawing.IChartPen)WpfConverter.ToChartPen (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), InnerSeries.Chart);
+			((Steema.TeeChart.Styles.BaseLine)((Steema.TeeChart.Styles.Line)Chart)).LinePen=(Steema.TeeChart.Drawing.IChartPen)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), Chart.Chart);
 		}
 
 		void OnFillChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			InnerSeries.Brush=(Steema.TeeChart.Drawing.IChartBrush)WpfConverter.ToChartBrush (eventArgs.NewValue as System.Windows.Media.Brush, InnerSeries.Chart);
+			Chart.Brush=(Steema.TeeChart.Drawing.IChartBrush)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (eventArgs.NewValue as System.Windows.Media.Brush, Chart.Chart);
 		}
 	}
 }

@@ -65,17 +65,17 @@ namespace TeeChart.Xaml.WPF.Series
 		}
 
 		/// <summary>
-		/// The cast assumes InnerSeries is the engine Pie from CreateSeries; any other series type
+		/// The cast assumes Chart is the engine Pie from CreateSeries; any other series type
 		/// throws InvalidCastException here.
 		/// </summary>
 		void OnStrokeChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			((Steema.TeeChart.Styles.Pie)InnerSeries).Pen=(Steema.TeeChart.Drawing.IChartPen)WpfConverter.ToChartPen (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), InnerSeries.Chart);
+			((Steema.TeeChart.Styles.Pie)Chart).Pen=(Steema.TeeChart.Drawing.IChartPen)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (CreatePen (eventArgs.NewValue as System.Windows.Media.Brush), Chart.Chart);
 		}
 
 		void OnFillChanged (System.Windows.DependencyPropertyChangedEventArgs eventArgs)
 		{
-			InnerSeries.Brush=(Steema.TeeChart.Drawing.IChartBrush)WpfConverter.ToChartBrush (eventArgs.NewValue as System.Windows.Media.Brush, InnerSeries.Chart);
+			Chart.Brush=(Steema.TeeChart.Drawing.IChartBrush)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform (eventArgs.NewValue as System.Windows.Media.Brush, Chart.Chart);
 		}
 	}
 }

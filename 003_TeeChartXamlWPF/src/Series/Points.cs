@@ -70,8 +70,8 @@ namespace TeeChart.Xaml.WPF.Series
         /// </summary>
         void DependencyPropertyChanged(DependencyPropertyChangedEventArgs e)
         {
-            ((Steema.TeeChart.Styles.Points)Series).Pointer = ((SeriesPointer)e.NewValue).chart;
-            ((Steema.TeeChart.Styles.Points)Series).Pointer.Chart = Series.Chart;
+            ((Steema.TeeChart.Styles.Points)Chart).Pointer = ((SeriesPointer)e.NewValue).chart;
+            ((Steema.TeeChart.Styles.Points)Chart).Pointer.Chart = Chart.Chart;
         }
 
         /// <summary>
@@ -109,7 +109,7 @@ namespace TeeChart.Xaml.WPF.Series
 
         private void LinePenChanged(DependencyPropertyChangedEventArgs e)
         {
-            ((Steema.TeeChart.Styles.Points)Series).LinePen = (Steema.TeeChart.Drawing.IChartPen)CreatePen(e.NewValue as Brush).Convert(Series.Chart);
+            ((Steema.TeeChart.Styles.Points)Chart).LinePen = (Steema.TeeChart.Drawing.IChartPen)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform(CreatePen(e.NewValue as Brush), Chart.Chart);
         }
 
         /// <summary>
@@ -117,7 +117,7 @@ namespace TeeChart.Xaml.WPF.Series
         /// </summary>
         private void Fill(Brush value)
         {
-            Series.Brush = (Steema.TeeChart.Drawing.IChartBrush)value.Convert(Series.Chart);
+            Chart.Brush = (Steema.TeeChart.Drawing.IChartBrush)Steema.TeeChart.WPF.Drawing.TransFormBruchTeePen.Transform(value, Chart.Chart);
         }
     }
 }

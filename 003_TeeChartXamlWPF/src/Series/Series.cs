@@ -558,6 +558,15 @@ namespace TeeChart.Xaml.WPF.Series
             }
         }
 
+        /// <summary>
+        /// Called once the series sits in a chart's collection: adds the points again in the order
+        /// of their source (Items or ItemsSource), so their labels follow that order.
+        /// </summary>
+        internal void SetLabelsOrder()
+        {
+            OnItemPropertyChanged(this, null);
+        }
+
         /// <summary>  
         /// Remove all the items from the chart.  
         /// </summary>  
