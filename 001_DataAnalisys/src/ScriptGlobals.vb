@@ -110,7 +110,7 @@ Public Class ScriptGlobals
     ''' </summary>
     Public Function FiltroLP(valore As Single, freqTaglio As Single) As Single
         If lp_idx >= lp_prev_y.Count Then lp_prev_y.Add(valore) ' Inizializza il primo valore
-        If freqTaglio <= 0 Then Return valore ' Nessun filtering
+        If freqTaglio <= 0 Then lp_idx += 1 : Return valore ' Nessun filtering
         Dim tau As Single = 1 / (2 * Math.PI * freqTaglio)
         Dim alpha = DeltaT / (tau + DeltaT)
         Dim res = lp_prev_y(lp_idx) + alpha * (valore - lp_prev_y(lp_idx))
@@ -127,7 +127,7 @@ Public Class ScriptGlobals
             hp_prev_x.Add(valore)
             hp_prev_y.Add(0)
         End If
-        If freqTaglio <= 0 Then Return valore
+        If freqTaglio <= 0 Then hp_idx += 1 : Return valore
         Dim tau As Single = 1 / (2 * Math.PI * freqTaglio)
         Dim alpha = tau / (tau + DeltaT)
         Dim res = alpha * (hp_prev_y(hp_idx) + valore - hp_prev_x(hp_idx))
