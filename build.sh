@@ -3,6 +3,8 @@
 # runs the tests under Mono and Xvfb. Usage: ./build.sh
 set -euo pipefail
 cd "$(dirname "$0")"
+mkdir -p stubs/Kernel32/bin
+gcc -shared -fPIC -Wall -o stubs/Kernel32/bin/libsdkernel32.so stubs/Kernel32/kernel32.c
 dotnet build DataStudio.slnx -c Release
 packages="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
 out=tests/DataAnalisys.Tests/bin/Release/net48
