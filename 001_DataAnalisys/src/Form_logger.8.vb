@@ -593,7 +593,7 @@ chiudi_porta:
 
 			'-------------- Se il checkbox di formattazione automatica conf canali è disabilitato
 			'-------------- suggerisce un nome predefinito con data-ora
-			If CheckBox1.Checked = False Then
+			If CheckBox6.Checked = False Then
 				saveFileDialog.FileName = "DataSet_" & DateTime.Now.ToString("yyyyMMdd_HHmm") & ".dat"
 
 			Else

@@ -11,6 +11,8 @@ Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly FileAnswers As New Queue(Of String)
     Public MessageAnswer As DialogResult = DialogResult.OK
+    ''' <summary>Answers for the program's own dialogs, by form type name: run once when such a form shows.</summary>
+    Public ReadOnly FormAnswers As New Dictionary(Of String, Action(Of Form))
 
     Private ReadOnly ready As New ManualResetEventSlim()
     Private uiContext As ApplicationContext
@@ -80,7 +82,13 @@ Public Module Ui
                         f.DialogResult = DialogResult.Cancel
                     Else
                         CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
-                        dialog.GetType().GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                    End If
+                Case Else
+                    Dim answer As Action(Of Form) = Nothing
+                    If FormAnswers.TryGetValue(f.GetType().Name, answer) Then
+                        FormAnswers.Remove(f.GetType().Name)
+                        answer(f)
                     End If
             End Select
         Next
