@@ -9,6 +9,8 @@ Public Class StartTests
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Ui.Run(Sub()
                    DataAnalisys.My.MySettings.Default.file_channels_configuration = ""
+                   ' A fresh default instance, as the program's start makes it (earlier tests may have shown one).
+                   DataAnalisys.My.MyProject.Forms.Form1 = Nothing
                    Dim form = DataAnalisys.My.MyProject.Forms.Form1
                    form.Show()
                    Assert.StartsWith("RENVOLIX DataStudio (ver. ", form.Text)
