@@ -10,11 +10,11 @@ Public Class Form1
     Public ContestoSupportoAI As String = ""
 
     ' Link diretto al file di testo esterno contenente solo il numero di versione (es. "1.0.1.5")
-    Private Const URL_VERSIONE As String = "https://updates.example/public/Software/DataStudio/versione_software.txt"
+    Private ReadOnly URL_VERSIONE As String = My.Settings.url_update_site & "versione_software.txt"
 
     ' Link per scaricare l'eseguibile aggiornato
-    Private Const URL_NUOVO_EXE As String = "https://updates.example/public/Software/DataStudio/DataStudio.exe"
-    Private Const URL_NUOVO_ZIP As String = "https://updates.example/public/Software/DataStudio/DataStudio.zip"
+    Private ReadOnly URL_NUOVO_EXE As String = My.Settings.url_update_site & "DataStudio.exe"
+    Private ReadOnly URL_NUOVO_ZIP As String = My.Settings.url_update_site & "DataStudio.zip"
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Form_logger.Show()

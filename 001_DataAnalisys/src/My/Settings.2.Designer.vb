@@ -105,6 +105,18 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/public/Software/DataStudio/")>  _
+        Public Property url_update_site() As String
+            Get
+                Return CType(Me("url_update_site"),String)
+            End Get
+            Set
+                Me("url_update_site") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
         Public Property auto_naming() As Boolean
             Get
