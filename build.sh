@@ -10,4 +10,6 @@ packages="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //
 out=tests/DataAnalisys.Tests/bin/Release/net48
 cp "$packages"/xunit.runner.console/2.9.3/tools/net48/* "$out"/
 cd "$out"
+# The tests keep their settings (user.config) apart from the user's own.
+export XDG_DATA_HOME="$(mktemp -d)"
 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1600x1000x24" mono xunit.console.exe DataAnalisys.Tests.dll -parallel none -noshadow
