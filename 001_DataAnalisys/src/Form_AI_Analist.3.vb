@@ -172,8 +172,9 @@ Partial Public Class Form_AI_Analist
                         expr = expr.Replace(userName, $"[CH{i}]")
                     End If
                     ' Default names are replaced for every index, even when a user name exists, so
-                    ' both spellings map to the same channel.
-                    expr = expr.Replace(defaultName, $"[CH{i}]")
+                    ' both spellings map to the same channel. They are matched as whole words, with
+                    ' or without brackets, so AN1 inside CAN1 or CAN1 inside CAN10 stays as it is.
+                    expr = Regex.Replace(expr, $"\[?\b{defaultName}\b\]?", $"[CH{i}]")
                 Next
                 expr = expr.Trim()
 

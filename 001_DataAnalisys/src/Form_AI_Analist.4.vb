@@ -280,6 +280,9 @@ Partial Public Class Form_AI_Analist
                 Try
                     ' Load data into the invisible Graph Form
                     tempForm.ImportaDatiDaFileDat(ofd.FileName, "A")
+                    ' A refused file has already been reported by the import and gives no samples:
+                    ' the dataset in use stays.
+                    If tempForm.Logger_Data_a.Samples.Count = 0 Then Return
 
                     ' Store reference to the data
                     CurrentLoggerData = tempForm.Logger_Data_a

@@ -220,9 +220,13 @@ Partial Public Class Form_AI_Analist
             ' Cerca il file nella cartella Fonts di Windows
             Dim fontDirectory As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Fonts)
             Dim fontFileName As String = GetFontFileName(faceName)
-            ' Reads the whole font file from the Windows Fonts folder; if the file is missing, the
-            ' exception from ReadAllBytes propagates to PdfSharp.
-            Return System.IO.File.ReadAllBytes(fontDirectory & "\" & fontFileName)
+            Dim fontPath As String = System.IO.Path.Combine(fontDirectory, fontFileName)
+            ' Outside Windows that folder holds no arial.ttf or cour.ttf: the Liberation fonts of the
+            ' same metrics (Debian package fonts-liberation) stand for them.
+            If Not System.IO.File.Exists(fontPath) Then fontPath = System.IO.Path.Combine("/usr/share/fonts/truetype/liberation", If(fontFileName.StartsWith("cour"), "LiberationMono-Regular.ttf", "LiberationSans-Regular.ttf"))
+            ' Reads the whole font file; if it is missing, the exception from ReadAllBytes
+            ' propagates to PdfSharp.
+            Return System.IO.File.ReadAllBytes(fontPath)
         End Function
 
         Private Function GetFontFileName(faceName As String) As String

@@ -18,7 +18,7 @@ namespace Microsoft.Web.WebView2.Core
 
 namespace Microsoft.Web.WebView2.WinForms
 {
-    public class WebView2 : Control
+    public class WebView2 : Control, System.ComponentModel.ISupportInitialize
     {
         public CoreWebView2 CoreWebView2 { get; private set; }
         public bool AllowExternalDrop { get; set; }
@@ -37,5 +37,9 @@ namespace Microsoft.Web.WebView2.WinForms
             EnsureCoreWebView2Async();
             CoreWebView2.NavigateToString(htmlContent);
         }
+
+        public void BeginInit() { }
+
+        public void EndInit() { }
     }
 }
