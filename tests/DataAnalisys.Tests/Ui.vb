@@ -64,6 +64,17 @@ Public Module Ui
             t.IsBackground = True
             t.Start()
             ready.Wait()
+            ' When the tests end, the windows are closed and the loop ends on the UI thread itself, so
+            ' unloading the tests never stops that thread in the middle of a paint.
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                                 invoker.Invoke(Sub()
+                                                                                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                                                                                        f.Dispose()
+                                                                                    Next
+                                                                                    uiContext.ExitThread()
+                                                                                End Sub)
+                                                                 t.Join(5000)
+                                                             End Sub
         End SyncLock
     End Sub
 
