@@ -60,7 +60,7 @@ Public Class Form_WIFI
 
         ' Carica l'ultimo periodo utilizzato (default 60 sec)
         Dim periodBackup As Integer = My.Settings.cloudPeriod
-        If periodBackup >= 0 AndAlso periodBackup <= 4 Then
+        If periodBackup >= 0 AndAlso periodBackup <= 3 Then
             ' Setting SelectedIndex raises SelectedIndexChanged, whose handler already applies the
             ' matching timer interval.
             CmbPeriod.SelectedIndex = periodBackup
@@ -145,7 +145,7 @@ Public Class Form_WIFI
     ''' </summary>
     Private Sub ElaboraStringa(dati As String)
         ' 1. LOG A VIDEO PER CONTROLLO (Es: "CH1=10.5; CH2=5.0...")
-        txtRawData.Text &= dati & vbCrLf
+        txtRawData.AppendText(dati & vbCrLf)
 
         ' 2. PARSING DELLE VARIABILI
         ' La struttura è: CH1=Val;CH2=Val...; ALARM1=ON... e alla fine MILLIS=... TIME=...
@@ -296,7 +296,7 @@ Public Class Form_WIFI
         ' Sends no request without a token or before the first value has been parsed.
         If Not String.IsNullOrEmpty(token) AndAlso ValoriDaInviareCloud.Count > 0 Then
             ' Prepariamo una sola Stringa
-            Dim url As String = $"https://blynk.cloud/external/api/batch/update?token={token}"
+            Dim url As String = $"{My.Settings.cloudServer}/external/api/batch/update?token={token}"
 
             ' Aggiungiamo tutti i canali accumulati alla stringa
             For Each coppia In ValoriDaInviareCloud
@@ -310,7 +310,7 @@ Public Class Form_WIFI
                 ' FARE SOLO PER DEBUG IN CONNEXIONE BLYNK
                 Console.WriteLine("Invio MULTIPLO a Blynk: " & urlLog)
                 ' The masked URL goes into the same box that collects every received line.
-                txtRawData.Text &= urlLog & vbCrLf 'Comandare solo Log su Grglia (NO MESSAGEBOX)
+                txtRawData.AppendText(urlLog & vbCrLf) 'Comandare solo Log su Grglia (NO MESSAGEBOX)
 
                 ' UNICA MANDATA ASINCRONA CHE ATTENDE RISPOSTA
                 Dim response = Await clientHTTP.GetAsync(url)

@@ -333,6 +333,18 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://blynk.cloud")>  _
+        Public Property cloudServer() As String
+            Get
+                Return CType(Me("cloudServer"),String)
+            End Get
+            Set
+                Me("cloudServer") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property url_cloud_service() As String
             Get
