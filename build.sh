@@ -4,8 +4,14 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build DataStudio.slnx -c Release
+# The native stand-ins: the pty shim for Mono's SerialPort and the logger device (see the README).
+mkdir -p stubs/PtyShim/bin stubs/LoggerDevice/bin
+gcc -shared -fPIC -O2 -o stubs/PtyShim/bin/ptyshim.so stubs/PtyShim/ptyshim.c -ldl
+gcc -O2 -o stubs/LoggerDevice/bin/logger-device stubs/LoggerDevice/logger-device.c
 packages="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
 out=tests/DataAnalisys.Tests/bin/Release/net48
 cp "$packages"/xunit.runner.console/2.9.3/tools/net48/* "$out"/
+# The tests open the logger stand-in's pty through SerialPort, which needs the shim in their process.
+export LD_PRELOAD="$PWD/stubs/PtyShim/bin/ptyshim.so"
 cd "$out"
 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1600x1000x24" mono xunit.console.exe DataAnalisys.Tests.dll -parallel none -noshadow
