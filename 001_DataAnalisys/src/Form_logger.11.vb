@@ -226,9 +226,10 @@ Partial Public Class Form_logger
                 If Not CheckBox1.Checked Then
                     salvaFile.FileName = "DataSet_" & number_dataset & "_" & DateTime.Now.ToString("yyyyMMdd_HHmm") & ".dat"
                 Else
-                    ' Splitting on vbCrLf matches the line ending AppendLine writes on Windows.
-                    ' Element 1 is the first sector line, because element 0 is the timestamp.
-                    Dim vet_data_array_txt() As String = Split(Split(data_read_all_notti.ToString, vbCrLf)(1), ",")
+                    ' Splitting on vbLf finds the line end AppendLine writes on any system (CRLF on
+                    ' Windows, LF under Mono). Element 1 is the first sector line, because element
+                    ' 0 is the timestamp.
+                    Dim vet_data_array_txt() As String = Split(Split(data_read_all_notti.ToString, vbLf)(1), ",")
                     testo_dataset_ricostruito = ""
                     For n As Integer = 0 To 15
                         ' Only the first 16 values are used, and only those in the printable range

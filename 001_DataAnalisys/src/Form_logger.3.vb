@@ -81,7 +81,10 @@ Partial Public Class Form_logger
         ' header is 25 px and the border is FixedSingle (2 px), the height becomes 115 + 10 = 125.
         DataGridView1.Height = CalcolaAltezzaTotaleDGV(DataGridView1) + 10
         DataGridView2.Height = CalcolaAltezzaTotaleDGV(DataGridView2) + 10
-        DataGridView3.Height = CalcolaAltezzaTotaleDGV(DataGridView3) + 10
+        ' The CAN grid also keeps room for its horizontal scrollbar. Under Mono its Fill columns can
+        ' overflow by a pixel or two, and without that room the two scrollbars switch each other on
+        ' and off, so the grid repaints without end and DoEvents (Send, Receive) never returns.
+        DataGridView3.Height = CalcolaAltezzaTotaleDGV(DataGridView3) + 10 + SystemInformation.HorizontalScrollBarHeight
         DataGridView4.Height = CalcolaAltezzaTotaleDGV(DataGridView4) + 10
         DataGridView5.Height = CalcolaAltezzaTotaleDGV(DataGridView5) + 10
 

@@ -692,12 +692,12 @@ Partial Public Class Form_logger
             pagina_com(1, 0) = &H0
             pagina_com(1, 1) = &HFA
         End If
-        ' Byte 2 of page 1 holds the identifier width in bits, 11 or 29, taken from the same combo
-        ' box's text.
-        If ComboBox1.Text = "11 bit" Then
+        ' Byte 2 of page 1 holds the identifier width in bits, 11 or 29, taken from ComboBox2's
+        ' text.
+        If ComboBox2.Text = "11 bit" Then
             pagina_com(1, 2) = 11
         End If
-        If ComboBox1.Text = "29 bit (Extended)" Then
+        If ComboBox2.Text = "29 bit (Extended)" Then
             pagina_com(1, 2) = 29
         End If
 
@@ -832,7 +832,7 @@ Partial Public Class Form_logger
                 If row.Cells("Protocol_3").Value = "OBD II - AFR" Then
                     pagina_com(1, 154 + temp1) = 8
                 End If
-                If row.Cells("Protocol_3").Value = "OBD II - O2 Sensor voltage" Then
+                If row.Cells("Protocol_3").Value = "OBD II - O2 sensor voltage" Then
                     pagina_com(1, 154 + temp1) = 9
                 End If
                 If row.Cells("Protocol_3").Value = "OBD II - Fuel quantity" Then
@@ -1025,7 +1025,7 @@ Partial Public Class Form_logger
 
 
         ' This field spans 96 to 127, 32 characters.
-        Dim name As String = TextBox15.Text
+        Dim name As String = TextBox16.Text
 
         For i As Integer = 0 To name.Length - 1
             pagina_com(3, 96 + i) = Asc(name(i))
@@ -1038,7 +1038,7 @@ Partial Public Class Form_logger
         End If
 
         ' This field spans 128 to 159, 32 characters.
-        Dim tok As String = TextBox15.Text
+        Dim tok As String = TextBox17.Text
 
         For i As Integer = 0 To tok.Length - 1
             pagina_com(3, 128 + i) = Asc(tok(i))
@@ -1052,7 +1052,7 @@ Partial Public Class Form_logger
 
         ' This field spans 160 to 166, 7 characters. Its padding through i = 7 reaches byte 167,
         ' which the URL copy below rewrites.
-        Dim id1234 As String = TextBox15.Text
+        Dim id1234 As String = TextBox18.Text
 
         For i As Integer = 0 To id1234.Length - 1
             pagina_com(3, 160 + i) = Asc(id1234(i))

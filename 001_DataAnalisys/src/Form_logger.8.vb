@@ -603,7 +603,7 @@ chiudi_porta:
 				Dim nome_CPU As String
 				Dim num_byte As Integer
 
-				temp = Split(Split(csvBuilderMotec.ToString, vbCrLf)(1), ",")
+				temp = Split(Split(csvBuilderMotec.ToString, vbLf)(1), ",")
 				nome_CPU = ""
 
 				' The first 16 byte values of that sector form the name, keeping only printable
