@@ -10,6 +10,7 @@ Public Class LoggerTests
 
     Private ReadOnly work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "logger-tests-" & Guid.NewGuid().ToString("N"))).FullName
     Private device As Process
+    Private main As Form1
     Private logger As Form_logger
 
     Public Sub New()
@@ -20,7 +21,11 @@ Public Class LoggerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If logger IsNot Nothing Then Ui.Run(Sub() logger.Close())
+        ' Form1 is closed as well, so the next test that shows it runs its Load again.
+        Ui.Run(Sub()
+                   If logger IsNot Nothing Then logger.Close()
+                   If main IsNot Nothing Then main.Close()
+               End Sub)
         If device IsNot Nothing Then
             device.Kill()
             device.WaitForExit()
@@ -97,7 +102,7 @@ Public Class LoggerTests
     ''' <summary>Opens Form_logger with one of Form1's buttons (SETTING, DOWNLOAD, CAN BRIDGE).</summary>
     Private Sub OpenLogger(button As Func(Of Form1, Button))
         Ui.Run(Sub()
-                   Dim main = DataAnalisys.My.MyProject.Forms.Form1
+                   main = DataAnalisys.My.MyProject.Forms.Form1
                    main.Show()
                    button(main).PerformClick()
                    logger = DataAnalisys.My.MyProject.Forms.Form_logger
