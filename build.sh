@@ -3,12 +3,18 @@
 # runs the tests under Mono and Xvfb. Usage: ./build.sh
 set -euo pipefail
 cd "$(dirname "$0")"
-mkdir -p stubs/Kernel32/bin
+# The native stand-ins (see the README): the kernel32 raw disk calls, the pty shim for Mono's
+# SerialPort and the logger device.
+mkdir -p stubs/Kernel32/bin stubs/PtyShim/bin stubs/LoggerDevice/bin
 gcc -shared -fPIC -Wall -o stubs/Kernel32/bin/libsdkernel32.so stubs/Kernel32/kernel32.c
+gcc -shared -fPIC -O2 -o stubs/PtyShim/bin/ptyshim.so stubs/PtyShim/ptyshim.c -ldl
+gcc -O2 -o stubs/LoggerDevice/bin/logger-device stubs/LoggerDevice/logger-device.c
 dotnet build DataStudio.slnx -c Release
 packages="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
 out=tests/DataAnalisys.Tests/bin/Release/net48
 cp "$packages"/xunit.runner.console/2.9.3/tools/net48/* "$out"/
+# The tests open the logger stand-in's pty through SerialPort, which needs the shim in their process.
+export LD_PRELOAD="$PWD/stubs/PtyShim/bin/ptyshim.so"
 cd "$out"
 # The tests keep their settings (user.config) apart from the user's own.
 export XDG_DATA_HOME="$(mktemp -d)"

@@ -23,13 +23,15 @@ Public Module Ui
     Public Sub Run(action As Action)
         StartUiThread()
         Dim failure As Exception = Nothing
-        invoker.Invoke(Sub()
-                           Try
-                               action()
-                           Catch ex As Exception
-                               failure = ex
-                           End Try
-                       End Sub)
+        Dim pending = invoker.BeginInvoke(Sub()
+                                           Try
+                                               action()
+                                           Catch ex As Exception
+                                               failure = ex
+                                           End Try
+                                       End Sub)
+        ' A UI thread that stays busy fails the test instead of hanging the run.
+        If Not pending.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("The UI thread did not finish the action.")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
