@@ -135,6 +135,15 @@ Public Class Form_OpzioniExportCSV
     End Sub
 
     ''' <summary>
+    ''' Control.LogicalToDeviceUnits, which Mono lacks: scales a 96-DPI size (or point) to this form's DPI.
+    ''' </summary>
+    Private Shadows Function LogicalToDeviceUnits(value As Size) As Size
+        Using g As Graphics = CreateGraphics()
+            Return New Size(CInt(value.Width * g.DpiX / 96), CInt(value.Height * g.DpiY / 96))
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Turns the checked radio button in each group into its separator string. If no branch
     ''' matches, the property keeps its previous value.
     ''' </summary>

@@ -382,6 +382,8 @@ Partial Public Class Form_graphs
     Private Sub Form_graphs_Closing(sender As Object, e As ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Empties the shared DatasetCaricato string on Form1 as this window closes.
         Form1.DatasetCaricato = ""
+        ' Windows closes the owned windows (values, map, laps) with their owner; Mono leaves them open.
+        For Each f In OwnedForms : f.Dispose() : Next
 
     End Sub
     Private Sub ToolStripButton16_Click(sender As Object, e As EventArgs) Handles ToolStripButton16.Click

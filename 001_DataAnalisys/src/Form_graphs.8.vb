@@ -262,8 +262,8 @@ Partial Public Class Form_graphs
 
             ' The dialog opens in the saved folder if it still exists, otherwise in the
             ' application folder.
-            If System.IO.Directory.Exists(My.Settings.dataset_default_folder) Then
-                fileDialog.InitialDirectory = My.Settings.dataset_default_folder
+            If System.IO.Directory.Exists(My.Settings.dataset_default_folder_b) Then
+                fileDialog.InitialDirectory = My.Settings.dataset_default_folder_b
             Else
                 fileDialog.InitialDirectory = Application.StartupPath
             End If

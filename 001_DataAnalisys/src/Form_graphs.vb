@@ -85,11 +85,11 @@ Partial Public Class Form_graphs
     Public Global_vData_B As Single(,) = New Single(99, 0) {}
 
     ''' <summary>
-    ''' New Integer(200) gives 201 elements, indexed 0 to 200 and all 0 at start; an index of 201 or
+    ''' 201 elements, indexed 0 to 200 and all -1 (the end mark: no laps) at start; an index of 201 or
     ''' more throws IndexOutOfRangeException.
     ''' </summary>
-    Public Global_LapTime_A As Integer() = New Integer(200) {}
-    Public Global_LapTime_B As Integer() = New Integer(200) {}
+    Public Global_LapTime_A As Integer() = Enumerable.Repeat(-1, 201).ToArray()
+    Public Global_LapTime_B As Integer() = Enumerable.Repeat(-1, 201).ToArray()
     ''' <summary>
     ''' Both counters start at 0 and are separate from the lap time arrays, which keep their fixed
     ''' size of 201 whatever the counters hold.
