@@ -80,7 +80,7 @@ Public Module Ui
                         f.DialogResult = DialogResult.Cancel
                     Else
                         CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
-                        dialog.GetType().GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
                     End If
             End Select
         Next
