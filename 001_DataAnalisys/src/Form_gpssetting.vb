@@ -3,16 +3,17 @@ Public Class Form_gpssetting
     ''' <summary>
     ''' Copies the saved settings into the controls so the dialog opens on the current values.
     ''' Assigning a NumericUpDown.Value outside its Minimum..Maximum raises an exception, which is
-    ''' why the lap distance and the radius are clamped before they are set.
+    ''' why the lap distance and the radius are clamped before they are set. A blank setting (Mono saves a
+    ''' setting left at its default as blank) leaves the control at its designer value.
     ''' </summary>
     Private Sub Form_gpssetting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        If My.Settings.gps_trigger_latitudine IsNot Nothing Then
+        If Not String.IsNullOrWhiteSpace(My.Settings.gps_trigger_latitudine) Then
             NumericUpDown1.Value = CSng(My.Settings.gps_trigger_latitudine)
         End If
-        If My.Settings.gps_trigger_longitudine IsNot Nothing Then
+        If Not String.IsNullOrWhiteSpace(My.Settings.gps_trigger_longitudine) Then
             NumericUpDown2.Value = CSng(My.Settings.gps_trigger_longitudine)
         End If
-        If My.Settings.gps_trigger_lap_distance IsNot Nothing Then
+        If Not String.IsNullOrWhiteSpace(My.Settings.gps_trigger_lap_distance) Then
 
             Dim v As Integer = CInt(My.Settings.gps_trigger_lap_distance)
 

@@ -263,12 +263,14 @@ Public Class GraphsTests
 
     <Fact>
     Public Sub GpsSettings_FromItsMenu_SaveTheLapTrigger()
+        ' Under Mono a setting saved while at its default comes back blank.
+        DataAnalisys.My.MySettings.Default.gps_trigger_lap_distance = " "
         Dim g = OpenGraphs()
         Ui.Run(Sub()
                    g.GToolStripMenuItem.PerformClick()
                    Dim s = DataAnalisys.My.MyProject.Forms.Form_gpssetting
                    Assert.True(s.Visible)
-                   Assert.Equal(45.00045D, s.NumericUpDown1.Value)
+                   Assert.Equal((45.00045D, 1000D), (s.NumericUpDown1.Value, s.NumericUpDown3.Value))
                    s.NumericUpDown8.Value = 20
                    s.NumericUpDown3.Value = 900
                    s.Button1.PerformClick()
