@@ -72,6 +72,11 @@ Partial Public Class Form_graphs
         ' 7. Esegui subito l'import
         ToolStripButton9.PerformClick()
 
+        ' Clicks on the dataset name boxes (info popups) come from the hosted text boxes: Mono's
+        ' ToolStripTextBox does not pass them on as its own Click.
+        AddHandler ToolStripTextBox1.TextBox.Click, AddressOf ToolStripTextBox1_Click
+        AddHandler ToolStripTextBox2.TextBox.Click, AddressOf ToolStripTextBox2_Click
+
     End Sub
 
     ''' <summary>

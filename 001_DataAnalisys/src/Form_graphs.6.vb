@@ -446,7 +446,7 @@ Partial Public Class Form_graphs
 
 
     ' POPUP con info file dataset
-    Private Sub ToolStripTextBox1_Click(sender As Object, e As EventArgs) Handles ToolStripTextBox1.Click
+    Private Sub ToolStripTextBox1_Click(sender As Object, e As EventArgs)
         ' verifica che ci siano dati caricati
         If Logger_Data_a.Samples.Count = 0 Then
             Return

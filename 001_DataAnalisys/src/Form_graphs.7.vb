@@ -582,7 +582,7 @@ Partial Public Class Form_graphs
 	''' <summary>
 	''' Shows the file name, sampling rate and sample count of dataset B when it has samples.
 	''' </summary>
-	Private Sub ToolStripTextBox2_Click(sender As Object, e As EventArgs) Handles ToolStripTextBox2.Click
+	Private Sub ToolStripTextBox2_Click(sender As Object, e As EventArgs)
 		' Controllo che il dataset esista prima di mostrare le informazioni
 		If Logger_Data_b.Samples.Count <> 0 Then
 			' Mostra informazioni del dataset

@@ -150,7 +150,12 @@ Friend Module GraphsData
 
     ''' <summary>Raises a control's protected mouse event (OnMouseDown, OnMouseMove, OnMouseUp) with the left button.</summary>
     Public Sub Mouse(target As Control, eventName As String, x As Integer, y As Integer)
-        GetType(Control).GetMethod(eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+        Raise(target, eventName, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On... method, as a user action would.</summary>
+    Public Sub Raise(target As Control, method As String, args As EventArgs)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
     End Sub
 
     ''' <summary>A private field of the program's object (Form_graphs' windows, ScottPlot data sources).</summary>
