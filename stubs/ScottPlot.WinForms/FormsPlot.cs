@@ -58,7 +58,8 @@ namespace ScottPlot.WinForms
             }
         }
 
-        private Pixel ToPixel(MouseEventArgs e) => new Pixel(e.X / DisplayScale, e.Y / DisplayScale);
+        // The plot is painted at device pixels (DisplayScale is kept, not applied), so mouse pixels are taken as they come.
+        private Pixel ToPixel(MouseEventArgs e) => new Pixel(e.X, e.Y);
 
         protected override void OnMouseDown(MouseEventArgs e)
         {
