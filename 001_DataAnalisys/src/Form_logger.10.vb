@@ -88,7 +88,7 @@ Partial Public Class Form_logger
                         New DatasetInfo(
                              dataset_numero(i),
                              dataset_indirizzo(i),
-                             dataset_indirizzo(i + 1) - dataset_indirizzo(i)
+                             dataset_indirizzo(indirizzoSuccessivo) - dataset_indirizzo(i)
                         ))
                     Else
                         listaDataset.Add(

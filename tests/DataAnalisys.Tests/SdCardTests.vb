@@ -32,7 +32,7 @@ Public Class SdCardTests
 
     ''' <summary>
     ''' Writes a card image: sector 1200 with the marker (or not) and the last written sector, the
-    ''' start-sector table from byte 12, and the datasets at the table's entries from 1300 up, in order.
+    ''' start-sector table (125 entries a sector from byte 12), and the datasets at the table's entries from 1300 up, in order.
     ''' </summary>
     Private Shared Function Card(name As String, marker As Boolean, table As Integer(), ParamArray datasets As Byte()()) As String
         Dim starts = table.Where(Function(s) s >= 1300).ToArray()
@@ -41,7 +41,7 @@ Public Class SdCardTests
         If marker Then Put(image, 1200 * 512, BitConverter.GetBytes(&HDDCCBBAA), False)
         Put(image, 1200 * 512 + 4, BitConverter.GetBytes(last))
         For j = 0 To table.Length - 1
-            Put(image, 1200 * 512 + 12 + 4 * j, BitConverter.GetBytes(table(j)))
+            Put(image, (1200 + j \ 125) * 512 + 12 + 4 * (j Mod 125), BitConverter.GetBytes(table(j)))
         Next
         For i = 0 To datasets.Length - 1
             datasets(i).CopyTo(image, starts(i) * 512)
@@ -122,12 +122,12 @@ Public Class SdCardTests
                    logger.txtPercorsoSD.Text = image
                    logger.Button9.PerformClick()
                    logger.ListBox2.SelectedIndex = 1
-                   ' The tab's Auto naming splits the sectors on CRLF, which Mono's AppendLine does not
-                   ' write (Form_logger.8.vb:606, mended by issue 6); the test names the file itself.
-                   logger.CheckBox6.Checked = False
+                   logger.CheckBox6.Checked = True
                    logger.CheckBox5.Checked = True
                    logger.CheckBox4.Checked = True
                    logger.Button10.PerformClick()
+                   ' Auto naming takes the logger's name from the dataset's first sector.
+                   Assert.Equal("SDTEST", logger.TextBox11.Text)
                End Sub)
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Downloaded sectors: 6"))
         Dim lines = IO.File.ReadAllLines(dat)
@@ -137,6 +137,20 @@ Public Class SdCardTests
         Assert.Equal("0.1000,1.5,1", IO.File.ReadAllLines(Path.Combine(Folder, "run1._AEM.csv"))(2))
         Assert.Contains("0.6000,9,6", IO.File.ReadAllLines(Path.Combine(Folder, "run1._Motec.csv")))
         Assert.True(IO.File.Exists(Path.Combine(Folder, "run1", "Channels_setting.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub Scan_PastAThousandDatasets_SizesTheLastSlotFromTheWrappedOne()
+        ' 1001 one-sector datasets: the table's ring keeps the latest 1000, the 1001st in slot 0, so
+        ' the size of dataset 1000 (slot 999) is taken from slot 0.
+        Dim table = Enumerable.Range(0, 1001).Select(Function(k) 1300 + k).ToArray()
+        Dim image = Card("ring.img", True, table, Enumerable.Repeat(New Byte(511) {}, 1001).ToArray())
+        Ui.Run(Sub()
+                   Dim logger = OpenMicroSdTab()
+                   logger.txtPercorsoSD.Text = image
+                   logger.Button9.PerformClick()
+                   Assert.Contains("Dataset Nr.001000,  Start address: 002299, Dimension: 00000.5Kbyte, Sectors: 00001", logger.TextBox7.Text)
+               End Sub)
     End Sub
 
 End Class
