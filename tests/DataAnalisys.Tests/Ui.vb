@@ -37,10 +37,12 @@ Public Module Ui
 
     ''' <summary>Lets the message loop run (async handlers, timers) until the condition holds.</summary>
     Public Sub Pump(condition As Func(Of Boolean), Optional seconds As Double = 20)
+        StartUiThread()
         Dim watch = Stopwatch.StartNew()
         Do Until condition()
             If watch.Elapsed.TotalSeconds > seconds Then Throw New TimeoutException("The UI did not reach the expected state.")
-            Application.DoEvents()
+            ' Only the UI thread runs its loop: X events taken by another thread can stall it.
+            If Not invoker.InvokeRequired Then Application.DoEvents()
             Thread.Sleep(10)
         Loop
     End Sub
