@@ -12,7 +12,9 @@ Public Class AIAnalystTests
     Implements IDisposable
 
     Private ReadOnly folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ai-tests-" & Guid.NewGuid().ToString("N"))).FullName
-    Private ReadOnly service As New AIServiceStandIn()
+    ''' <summary>The AI-service stand-in on a free port; its first line gives its address.</summary>
+    Private ReadOnly service As New StandIn("AIService.exe", {"0"})
+    Private ReadOnly serviceUrl As String = Regex.Match(service.FirstLine, "http://\S+").Value
 
     Public Sub New()
         Ui.Messages.Clear()
@@ -21,8 +23,8 @@ Public Class AIAnalystTests
             Dim s = DataAnalisys.My.MySettings.Default
             s.ProviderScelto = "2"
             s.ChiaveAPI_OpenAI = "test-key"
-            s.URLChiamataAI_ChatGPT = service.Url & "v1/chat/completions"
-            s.URLChiamataAI_Gemini = service.Url & "v1beta/models/gemini-2.0-flash:generateContent?key="
+            s.URLChiamataAI_ChatGPT = serviceUrl & "v1/chat/completions"
+            s.URLChiamataAI_Gemini = serviceUrl & "v1beta/models/gemini-2.0-flash:generateContent?key="
             s.InformazioniDiSupportoAI = ""
             s.ContestoSupportoAI = ""
         Catch
@@ -125,17 +127,17 @@ Public Class AIAnalystTests
     Public Sub AILink_SavesBothAddresses_AndTheNextCallGoesThere()
         Ui.FormAnswers("Form") = Sub(f)
                                      Dim boxes = f.Controls.OfType(Of TextBox)().ToList()
-                                     boxes(0).Text = service.Url & "g/v1beta/models/m:generateContent?key="
-                                     boxes(1).Text = " " & service.Url & "o/v1/chat/completions "
+                                     boxes(0).Text = serviceUrl & "g/v1beta/models/m:generateContent?key="
+                                     boxes(1).Text = " " & serviceUrl & "o/v1/chat/completions "
                                      CType(f.AcceptButton, Button).PerformClick()
                                  End Sub
         Ui.Run(Sub() OpenAnalyst().AILinkToolStripMenuItem.PerformClick())
         Dim s = DataAnalisys.My.MySettings.Default
-        Assert.Equal(service.Url & "g/v1beta/models/m:generateContent?key=", s.URLChiamataAI_Gemini)
-        Assert.Equal(service.Url & "o/v1/chat/completions", s.URLChiamataAI_ChatGPT)
+        Assert.Equal(serviceUrl & "g/v1beta/models/m:generateContent?key=", s.URLChiamataAI_Gemini)
+        Assert.Equal(serviceUrl & "o/v1/chat/completions", s.URLChiamataAI_ChatGPT)
 
         Ask(MadeDataset(), "How does IMU1 vibrate?")
-        Assert.StartsWith("POST /o/v1/chat/completions ", service.Lines(1))
+        Assert.StartsWith("POST /o/v1/chat/completions ", service.Lines.ElementAt(1))
     End Sub
 
     <Fact>
@@ -340,36 +342,6 @@ Friend Module DatFile
         For i = 0 To 3 : fields(at + i) = CStr(bytes(3 - i)) : Next
     End Sub
 End Module
-
-''' <summary>Starts the AI-service stand-in (AIService.exe, beside the tests) on a free port and stops it.</summary>
-Friend Class AIServiceStandIn
-    Implements IDisposable
-
-    Public ReadOnly Url As String
-    ''' <summary>What it printed: its address, then one line per request.</summary>
-    Public ReadOnly Lines As New List(Of String)
-    Private ReadOnly process As New Process()
-
-    Public Sub New()
-        Dim started As New Threading.ManualResetEventSlim()
-        process.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AIService.exe") & """ 0") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        AddHandler process.OutputDataReceived, Sub(s, e)
-                                                    If e.Data Is Nothing Then Return
-                                                    SyncLock Lines : Lines.Add(e.Data) : End SyncLock
-                                                    started.Set()
-                                                End Sub
-        process.Start()
-        process.BeginOutputReadLine()
-        started.Wait(TimeSpan.FromSeconds(20))
-        Url = Regex.Match(Lines.FirstOrDefault(), "http://\S+").Value
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        process.Kill()
-        process.WaitForExit()
-    End Sub
-End Class
 
 ''' <summary>Answers one HTTP request on 127.0.0.1 with the given body and keeps what was asked.</summary>
 Friend Class OneRequest
