@@ -255,12 +255,15 @@ Public Class AIAnalystTests
 
     ''' <summary>600 samples at 100 Hz: IMU1 (slot 4) a 5 Hz sine, AN1 (slot 14) following it, CAN1 (slot 22) a ramp.</summary>
     Private Function MadeDataset() As String
-        Dim file = Path.Combine(folder, "run.dat")
-        DatFile.Write(file, 100, 600, New Dictionary(Of Integer, Func(Of Double, Double)) From {
-            {4, Function(t) 2 * Math.Sin(2 * Math.PI * 5 * t)},
-            {14, Function(t) 1 + Math.Sin(2 * Math.PI * 5 * t)},
-            {22, Function(t) 1000 + 100 * t}})
-        Return file
+        Dim ch(37, 599) As Single
+        For i = 0 To 599
+            Dim t As Double = i / 100
+            ch(4, i) = CSng(2 * Math.Sin(2 * Math.PI * 5 * t))
+            ch(14, i) = CSng(1 + Math.Sin(2 * Math.PI * 5 * t))
+            ch(22, i) = CSng(1000 + 100 * t)
+        Next
+        ' Only IMU1, ANALOG1 and CAN1 are active (the first bit of masks 97, 99 and 100).
+        Return GraphsData.WriteDat("ai-run", ch, 100, New Dictionary(Of Integer, Integer) From {{96, 0}, {97, 1}, {99, 1}, {100, 1}})
     End Function
 
     ''' <summary>
@@ -308,40 +311,6 @@ Public Class AIAnalystTests
 #End Region
 
 End Class
-
-''' <summary>Writes logger .dat files as ImportaDatiDaFileDat reads them.</summary>
-Friend Module DatFile
-    ''' <summary>
-    ''' Five header lines (line 2: each channel's rate in fields 20..57, the enable masks in fields
-    ''' 96..101), then lines of three samples in 162-field strides: the tick in fields 8..11 and
-    ''' channel c in fields 18+4c..21+4c, big-endian.
-    ''' </summary>
-    Sub Write(file As String, rate As Integer, count As Integer, channels As Dictionary(Of Integer, Func(Of Double, Double)))
-        Dim head = Enumerable.Repeat("0", 102).ToArray()
-        For c = 0 To 37 : head(20 + c) = CStr(rate) : Next
-        Dim firstSlot = {0, 4, 10, 14, 22, 30}
-        For Each c In channels.Keys
-            Dim g = Array.FindLastIndex(firstSlot, Function(s) s <= c)
-            head(96 + g) = CStr(CInt(head(96 + g)) Or (1 << (c - firstSlot(g))))
-        Next
-        Dim lines As New List(Of String) From {"DAT", String.Join(",", head), "", "", ""}
-        For first = 0 To count - 1 Step 3
-            Dim f = Enumerable.Repeat("0", 512).ToArray()
-            For d = 0 To 2
-                Put(f, d * 162 + 8, BitConverter.GetBytes(first + d))
-                For Each ch In channels
-                    Put(f, d * 162 + 18 + 4 * ch.Key, BitConverter.GetBytes(CSng(ch.Value((first + d) / rate))))
-                Next
-            Next
-            lines.Add(String.Join(",", f))
-        Next
-        IO.File.WriteAllLines(file, lines)
-    End Sub
-
-    Private Sub Put(fields() As String, at As Integer, bytes() As Byte)
-        For i = 0 To 3 : fields(at + i) = CStr(bytes(3 - i)) : Next
-    End Sub
-End Module
 
 ''' <summary>Answers one HTTP request on 127.0.0.1 with the given body and keeps what was asked.</summary>
 Friend Class OneRequest
