@@ -39,51 +39,36 @@ Public Class LoggerTests
     ''' GPS), then 3 records a sector: ticks at +8, the 38 channel floats at +18, big-endian.
     ''' </summary>
     Private Function MakeCard(ParamArray dataSectors() As Integer) As String
-        Dim start As Integer = 1300
         Dim starts As New List(Of Integer)
-        Dim image(1300 * 512 + (dataSectors.Sum() + 4 * dataSectors.Length) * 512 - 1) As Byte
+        Dim datasets As New List(Of Byte())
+        Dim start As Integer = 1300
         For d As Integer = 1 To dataSectors.Length
             starts.Add(start)
-            Dim header As Integer = start * 512
-            Text.Encoding.ASCII.GetBytes("TRACK" & d).CopyTo(image, header)
-            Dim marker() As Byte = {&HAA, &HBB, &HCC, &HDD}
-            marker.CopyTo(image, header + 16)
+            Dim bytes(512 * (4 + dataSectors(d - 1)) - 1) As Byte
+            Text.Encoding.ASCII.GetBytes("TRACK" & d).CopyTo(bytes, 0)
+            CardImage.Put(bytes, 16, BitConverter.GetBytes(&HDDCCBBAA), False)
             For c As Integer = 0 To 37
-                image(header + 20 + c) = 10
+                bytes(20 + c) = 10
             Next
             For m As Integer = 97 To 101
-                image(header + m) = &HFF
+                bytes(m) = &HFF
             Next
             For k As Integer = 0 To dataSectors(d - 1) * 3 - 1
-                Dim record As Integer = (start + 4 + k \ 3) * 512 + (k Mod 3) * 162
-                BigEndian(k + 1).CopyTo(image, record + 8)
+                Dim record As Integer = (4 + k \ 3) * 512 + (k Mod 3) * 162
+                CardImage.Put(bytes, record + 8, BitConverter.GetBytes(k + 1))
                 For c As Integer = 0 To 37
-                    BigEndian(Value(d, k, c)).CopyTo(image, record + 18 + 4 * c)
+                    CardImage.Put(bytes, record + 18 + 4 * c, BitConverter.GetBytes(Value(d, k, c)))
                 Next
             Next
-            start += 4 + dataSectors(d - 1)
+            datasets.Add(bytes)
+            start += bytes.Length \ 512
         Next
-        Dim index As Integer = 1200 * 512
-        Dim indexMarker() As Byte = {&HAA, &HBB, &HCC, &HDD}
-        indexMarker.CopyTo(image, index)
-        BigEndian(start - 1).CopyTo(image, index + 4)
-        For i As Integer = 0 To starts.Count - 1
-            BigEndian(starts(i)).CopyTo(image, index + 12 + 4 * i)
-        Next
-        Dim card As String = Path.Combine(work, "card.img")
-        File.WriteAllBytes(card, image)
-        Return card
+        Return CardImage.Write(Path.Combine(work, "card.img"), True, starts.ToArray(), datasets.ToArray())
     End Function
 
     ''' <summary>Channel c of record k of dataset d on the made card.</summary>
     Private Shared Function Value(d As Integer, k As Integer, c As Integer) As Single
         Return d * 100 + c + k / 2
-    End Function
-
-    Private Shared Function BigEndian(v As Object) As Byte()
-        Dim bytes() As Byte = BitConverter.GetBytes(v)
-        Array.Reverse(bytes)
-        Return bytes
     End Function
 
     ''' <summary>Starts the logger stand-in on the card and waits until its pty is registered.</summary>

@@ -15,7 +15,7 @@ Public Class SdCardTests
     Private Shared Function Dataset(name As String, dataSectors As Integer) As Byte()
         Dim bytes(512 * (4 + dataSectors) - 1) As Byte
         Encoding.ASCII.GetBytes(name).CopyTo(bytes, 0)
-        Put(bytes, 16, BitConverter.GetBytes(&HDDCCBBAA), False)
+        CardImage.Put(bytes, 16, BitConverter.GetBytes(&HDDCCBBAA), False)
         For ch = 0 To 37
             bytes(20 + ch) = 10
         Next
@@ -23,39 +23,17 @@ Public Class SdCardTests
         bytes(99) = 1
         For k = 0 To dataSectors * 3 - 1
             Dim record = (4 + k \ 3) * 512 + (k Mod 3) * 162
-            Put(bytes, record + 8, BitConverter.GetBytes(k + 1))
-            Put(bytes, record + 18, BitConverter.GetBytes(CSng(1.5 * (k + 1))))
-            Put(bytes, record + 18 + 4 * 14, BitConverter.GetBytes(CSng(k + 1)))
+            CardImage.Put(bytes, record + 8, BitConverter.GetBytes(k + 1))
+            CardImage.Put(bytes, record + 18, BitConverter.GetBytes(CSng(1.5 * (k + 1))))
+            CardImage.Put(bytes, record + 18 + 4 * 14, BitConverter.GetBytes(CSng(k + 1)))
         Next
         Return bytes
     End Function
 
-    ''' <summary>
-    ''' Writes a card image: sector 1200 with the marker (or not) and the last written sector, the
-    ''' start-sector table (125 entries a sector from byte 12), and the datasets at the table's entries from 1300 up, in order.
-    ''' </summary>
     Private Shared Function Card(name As String, marker As Boolean, table As Integer(), ParamArray datasets As Byte()()) As String
-        Dim starts = table.Where(Function(s) s >= 1300).ToArray()
-        Dim last = starts.Last() + datasets.Last().Length \ 512 - 1
-        Dim image(512 * (last + 1) - 1) As Byte
-        If marker Then Put(image, 1200 * 512, BitConverter.GetBytes(&HDDCCBBAA), False)
-        Put(image, 1200 * 512 + 4, BitConverter.GetBytes(last))
-        For j = 0 To table.Length - 1
-            Put(image, (1200 + j \ 125) * 512 + 12 + 4 * (j Mod 125), BitConverter.GetBytes(table(j)))
-        Next
-        For i = 0 To datasets.Length - 1
-            datasets(i).CopyTo(image, starts(i) * 512)
-        Next
         Directory.CreateDirectory(Folder)
-        Dim file = Path.Combine(Folder, name)
-        IO.File.WriteAllBytes(file, image)
-        Return file
+        Return CardImage.Write(Path.Combine(Folder, name), marker, table, datasets)
     End Function
-
-    Private Shared Sub Put(target As Byte(), offset As Integer, value As Byte(), Optional bigEndian As Boolean = True)
-        If bigEndian Then Array.Reverse(value)
-        value.CopyTo(target, offset)
-    End Sub
 
     ''' <summary>Two datasets at 1300 (6 sectors) and 1306 (5 sectors); the entries 5 and 1299 are not datasets.</summary>
     Private Shared Function TwoDatasetCard(Optional marker As Boolean = True) As String
