@@ -321,10 +321,7 @@ Friend Class OneRequest
     Private ReadOnly listener As New HttpListener()
 
     Public Sub New(reply As String)
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Url = $"http://127.0.0.1:{CType(probe.LocalEndpoint, IPEndPoint).Port}/"
-        probe.Stop()
+        Url = $"http://127.0.0.1:{UpdateSite.Server.FreePort()}/"
         listener.Prefixes.Add(Url)
         listener.Start()
         Task.Run(Sub()
