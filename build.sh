@@ -16,6 +16,10 @@ cp "$packages"/xunit.runner.console/2.9.3/tools/net48/* "$out"/
 # The tests open the logger stand-in's pty through SerialPort, which needs the shim in their process.
 export LD_PRELOAD="$PWD/stubs/PtyShim/bin/ptyshim.so"
 cd "$out"
-# The tests keep their settings (user.config) apart from the user's own.
-export XDG_DATA_HOME="$(mktemp -d)"
+# The tests keep their settings (user.config) and Mono's file-dialog state apart from the user's
+# own, in a home of their own with a Desktop folder: Mono's file dialog opens there when the folder
+# it last showed is gone, and stops at a message when the Desktop is missing.
+export HOME="$(mktemp -d)"
+export XDG_DATA_HOME="$HOME/.local/share" XDG_CONFIG_HOME="$HOME/.config"
+mkdir "$HOME/Desktop"
 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1600x1000x24" mono xunit.console.exe DataAnalisys.Tests.dll -parallel none -noshadow

@@ -18,6 +18,8 @@ Public Module Ui
     Private uiContext As ApplicationContext
     Private invoker As Control
     Private WithEvents dialogTimer As System.Windows.Forms.Timer
+    ''' <summary>Dialogs whose answer is posted and has not run yet.</summary>
+    Private ReadOnly answering As New HashSet(Of Form)
 
     ''' <summary>Runs the action on the UI thread and waits for it; its exceptions reach the test.</summary>
     Public Sub Run(action As Action)
@@ -69,9 +71,10 @@ Public Module Ui
             t.Start()
             ready.Wait()
             ' When the tests end, the windows are closed and the loop ends on the UI thread itself, so
-            ' unloading the tests never stops that thread in the middle of a paint.
+            ' unloading the tests never stops that thread in the middle of a paint; a UI thread stuck
+            ' in a failed test does not hold the unload.
             AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
-                                                                 invoker.Invoke(Sub()
+                                                                 invoker.BeginInvoke(Sub()
                                                                                     For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                                                                                         f.Dispose()
                                                                                     Next
@@ -84,7 +87,7 @@ Public Module Ui
 
     Private Sub AnswerDialogs() Handles dialogTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not f.Visible Then Continue For
+            If Not f.Visible OrElse answering.Contains(f) Then Continue For
             Select Case f.GetType().Name
                 Case "MessageBoxForm"
                     Messages.Add(CStr(Field(f, "msgbox_text")))
@@ -96,17 +99,31 @@ Public Module Ui
                     If path Is Nothing Then
                         f.DialogResult = DialogResult.Cancel
                     Else
-                        CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
-                        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                        Post(f, Sub()
+                                    CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
+                                    GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
+                                End Sub)
                     End If
                 Case Else
                     Dim answer As Action(Of Form) = Nothing
                     If FormAnswers.TryGetValue(f.GetType().Name, answer) Then
                         FormAnswers.Remove(f.GetType().Name)
-                        answer(f)
+                        Post(f, Sub() answer(f))
                     End If
             End Select
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Answers the dialog after the tick: Mono skips a timer's ticks while its tick runs, so a window
+    ''' that the answer opens (Mono's overwrite prompt, the form's own message) would stay unanswered.
+    ''' </summary>
+    Private Sub Post(f As Form, answer As Action)
+        answering.Add(f)
+        invoker.BeginInvoke(Sub()
+                                answering.Remove(f)
+                                answer()
+                            End Sub)
     End Sub
 
     Private Function Field(target As Object, name As String) As Object
