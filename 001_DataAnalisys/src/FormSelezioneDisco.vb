@@ -28,9 +28,10 @@ Public Class FormSelezioneDisco
 
     Private Sub CaricaDischiFisici()
         Try
-            Dim searcher As New ManagementObjectSearcher("SELECT * FROM Win32_DiskDrive")
+            Using searcher As New ManagementObjectSearcher("SELECT * FROM Win32_DiskDrive"), dischi As ManagementObjectCollection = searcher.Get()
 
-            For Each disk As ManagementObject In searcher.Get()
+            For Each disk As ManagementObject In dischi
+                Using disk
                 Dim caption As String = CStr(disk("Caption"))
                 Dim model As String = CStr(disk("Model"))
                 Dim deviceID As String = CStr(disk("DeviceID"))
@@ -50,7 +51,9 @@ Public Class FormSelezioneDisco
                 item.SubItems.Add(deviceID) ' Percorso fisico nascosto
 
                 lvDischi.Items.Add(item)
+                End Using
             Next
+            End Using
         Catch ex As Exception
             ' Any failure, even partway through the loop, stops loading, and rows already added
             ' stay in the list.

@@ -1,8 +1,9 @@
 // Stand-in for System.Management's WMI query of Win32_DiskDrive (Mono's System.Management throws
 // NotImplementedException). It holds only what FormSelezioneDisco uses: the searcher, Get(), and
-// the properties Caption, Model, DeviceID and Size of each disk. It answers from this machine's
-// block devices (/sys/block, loop/ram/zram left out) and from SD card image files named by the
-// environment variable SD_CARD_IMAGES: image files or folders of *.img, separated by ':'.
+// the properties Caption, Model, DeviceID and Size of each disk, and Dispose (nothing to release).
+// It answers from this machine's block devices (/sys/block, loop/ram/zram left out) and from SD
+// card image files named by the environment variable SD_CARD_IMAGES: image files or folders of
+// *.img, separated by ':'.
 // DeviceID is the path that the kernel32 stand-in (stubs/Kernel32) opens: /dev/<name> or the image.
 using System;
 using System.Collections;
@@ -12,7 +13,7 @@ using System.Linq;
 
 namespace System.Management
 {
-    public class ManagementObject
+    public class ManagementObject : IDisposable
     {
         private readonly Dictionary<string, object> properties;
 
@@ -20,18 +21,22 @@ namespace System.Management
 
         public object this[string propertyName] =>
             properties.TryGetValue(propertyName, out var value) ? value : null;
+
+        public void Dispose() { }
     }
 
-    public class ManagementObjectCollection : IEnumerable
+    public class ManagementObjectCollection : IEnumerable, IDisposable
     {
         private readonly List<ManagementObject> items;
 
         internal ManagementObjectCollection(List<ManagementObject> items) => this.items = items;
 
         public IEnumerator GetEnumerator() => items.GetEnumerator();
+
+        public void Dispose() { }
     }
 
-    public class ManagementObjectSearcher
+    public class ManagementObjectSearcher : IDisposable
     {
         private readonly string queryString;
 
@@ -74,5 +79,7 @@ namespace System.Management
             });
 
         private static string ReadLine(string path) => File.Exists(path) ? File.ReadAllText(path).Trim() : null;
+
+        public void Dispose() { }
     }
 }
