@@ -212,7 +212,8 @@ Partial Public Class Form_AI_Analist
                     Next
 
                     Dim timesString = String.Join(", ", peaksDetails)
-                    Return $"Found {peakCount} peaks > {thr}. Max Peak: {maxPeakVal:F2}. First peaks at: {timesString}..."
+                    Dim maxPeakText As String = If(peakCount > 0, maxPeakVal.ToString("F2"), "N/A")
+                    Return $"Found {peakCount} peaks > {thr}. Max Peak: {maxPeakText}. First peaks at: {timesString}..."
 
                 Case "plot_chart"
                     ' 1. Recupera i parametri inviati dall'AI
