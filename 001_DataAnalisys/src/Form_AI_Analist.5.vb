@@ -211,8 +211,9 @@ Partial Public Class Form_AI_Analist
             ElseIf isItalic Then
                 nameKey &= " Italic"
             End If
-            ' The returned face name is familyName unchanged, and GetFont later receives that same
-            ' name.
+            ' For Arial the returned face name carries the style, so GetFont loads the matching
+            ' style file; other families keep familyName and simulated styling.
+            If familyName.ToLower().Contains("arial") Then Return New PdfSharp.Fonts.FontResolverInfo(nameKey)
             Return New PdfSharp.Fonts.FontResolverInfo(familyName, isBold, isItalic)
         End Function
 
@@ -221,9 +222,10 @@ Partial Public Class Form_AI_Analist
             Dim fontDirectory As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Fonts)
             Dim fontFileName As String = GetFontFileName(faceName)
             Dim fontPath As String = System.IO.Path.Combine(fontDirectory, fontFileName)
-            ' Outside Windows that folder holds no arial.ttf or cour.ttf: the Liberation fonts of the
-            ' same metrics (Debian package fonts-liberation) stand for them.
-            If Not System.IO.File.Exists(fontPath) Then fontPath = System.IO.Path.Combine("/usr/share/fonts/truetype/liberation", If(fontFileName.StartsWith("cour"), "LiberationMono-Regular.ttf", "LiberationSans-Regular.ttf"))
+            ' Outside Windows that folder holds no arial*.ttf or cour.ttf: the Liberation fonts of the
+            ' same metrics (Debian package fonts-liberation), style for style, stand for them.
+            Dim stile As String = If(fontFileName = "arialbi.ttf", "BoldItalic", If(fontFileName = "arialbd.ttf", "Bold", If(fontFileName = "ariali.ttf", "Italic", "Regular")))
+            If Not System.IO.File.Exists(fontPath) Then fontPath = System.IO.Path.Combine("/usr/share/fonts/truetype/liberation", If(fontFileName.StartsWith("cour"), "LiberationMono-Regular.ttf", "LiberationSans-" & stile & ".ttf"))
             ' Reads the whole font file; if it is missing, the exception from ReadAllBytes
             ' propagates to PdfSharp.
             Return System.IO.File.ReadAllBytes(fontPath)
