@@ -69,7 +69,7 @@ Partial Class Form_AI_Analist
         ' 
         CloseDatasetToolStripMenuItem.Image = CType(resources.GetObject("CloseDatasetToolStripMenuItem.Image"), Image)
         CloseDatasetToolStripMenuItem.Name = "CloseDatasetToolStripMenuItem"
-        CloseDatasetToolStripMenuItem.ShortcutKeys = CType((Keys.Control Or Keys.C), Keys)
+        CloseDatasetToolStripMenuItem.ShortcutKeys = CType((Keys.Control Or Keys.W), Keys)
         CloseDatasetToolStripMenuItem.Size = New Size(496, 48)
         CloseDatasetToolStripMenuItem.Text = "Close Dataset"
         ' 
