@@ -41,10 +41,11 @@ Public Class Form_FFT
 
     Private Sub PopolaComboBoxCanale()
         cmbChannel.Items.Clear()
-        ' The channel list is always built from dataset A (Logger_Data_a). ButtonPlot_Click, by
-        ' contrast, switches to dataset B when that one is active.
+        ' The channel list is built from the dataset the main window marks as active, the same one
+        ' ButtonPlot_Click analyses.
         Dim f As Form_graphs = My.Forms.Form_graphs
         Dim dataset As Form_graphs.LoggerData = f.Logger_Data_a
+        If f.DatasetAttivo = "B" Then dataset = f.Logger_Data_b
 
         If dataset Is Nothing OrElse dataset.Samples.Count = 0 Then Return
 
@@ -90,6 +91,7 @@ Public Class Form_FFT
 
             If startIdx < 0 Then startIdx = 0
             If endIdx >= datiOriginali.Length Then endIdx = datiOriginali.Length - 1
+            If endIdx < 0 Then endIdx = 0
             ' After clamping, a view lying wholly past the data collapses to a single sample. The
             ' length check below then rejects it.
             If startIdx > endIdx Then startIdx = endIdx
