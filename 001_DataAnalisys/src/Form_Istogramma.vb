@@ -33,8 +33,8 @@ Public Class Form_Istogramma
         If cmbDataRange.Items.Count > 0 Then
             cmbDataRange.SelectedIndex = 0
         End If
-        ' This runs after those plots and replaces the channel-name label with "Value".
-        FormsPlotHist.Plot.Axes.Bottom.Label.Text = "Value"
+        ' This runs after those plots, so "Value" is set only when no channel was plotted.
+        If cmbChannel.SelectedItem Is Nothing Then FormsPlotHist.Plot.Axes.Bottom.Label.Text = "Value"
         FormsPlotHist.Plot.Axes.Left.Label.Text = "Frequency (Count)"
         FormsPlotHist.Refresh()
 
