@@ -353,7 +353,7 @@ Public Class Form_Laps
             If lap.NumeroLap = 0 Then
                 ' Primo giro: parte dall'inizio
                 startA_Sec = 0
-                endA_Sec = CDbl(parentGrafici.Global_total_samples_A) / parentGrafici.Global_frequency_A
+                endA_Sec = CDbl(If(ListaLaps.Count > 1 AndAlso ListaLaps(1).ValidoA, lapTimeA_idx(1), parentGrafici.Global_total_samples_A)) / parentGrafici.Global_frequency_A
             Else
                 Dim startIdx As Integer = lapTimeA_idx(lap.NumeroLap)
                 ' The end index falls back to the last sample when the lap number equals
@@ -371,7 +371,7 @@ Public Class Form_Laps
             If lap.NumeroLap = 0 Then
                 ' Primo giro: parte dall'inizio
                 startB_Sec = 0
-                endB_Sec = CDbl(parentGrafici.Global_total_samples_B) / parentGrafici.Global_frequency_B
+                endB_Sec = CDbl(If(ListaLaps.Count > 1 AndAlso ListaLaps(1).ValidoB, lapTimeB_idx(1), parentGrafici.Global_total_samples_B)) / parentGrafici.Global_frequency_B
             Else
                 Dim startIdx As Integer = lapTimeB_idx(lap.NumeroLap)
                 Dim endIdx As Integer = If(lap.NumeroLap = parentGrafici.LapNumner_B, parentGrafici.Global_total_samples_B - 1, lapTimeB_idx(lap.NumeroLap + 1))
