@@ -313,7 +313,7 @@ Public Class Form_MappaTraiettoria
             cursorePosizione.Shape = MarkerShape.Cross
             cursorePosizione.Size = 65
             cursorePosizione.LineWidth = 3
-            cursorePosizione.Color = Colors.Black
+            cursorePosizione.Color = cursorColor
             cursorePosizione.IsVisible = True
         Else
             cursorePosizione.IsVisible = False
@@ -345,10 +345,11 @@ Public Class Form_MappaTraiettoria
     ''' constructor applies them only when the stored width exceeds 100.
     ''' </summary>
     Private Sub Form_MappaTraiettoria_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        My.Settings.FormMap_X = Me.Location.X
-        My.Settings.FormMap_Y = Me.Location.Y
-        My.Settings.FormMap_Width = Me.Size.Width
-        My.Settings.FormMap_Height = Me.Size.Height
+        Dim b As Rectangle = If(Me.WindowState = FormWindowState.Normal, Me.Bounds, Me.RestoreBounds)
+        My.Settings.FormMap_X = b.X
+        My.Settings.FormMap_Y = b.Y
+        My.Settings.FormMap_Width = b.Width
+        My.Settings.FormMap_Height = b.Height
         My.Settings.Save()
 
     End Sub
