@@ -182,13 +182,17 @@ Public Class Form_ScanSD
 
                     ricevuto = serialPort1.ReadByte()
                     controllo = controllo & " - " & ricevuto
-                    ' The echoed value is written back into NumericUpDown1. A value above its
-                    ' Maximum makes the setter throw, and the Catch handles that.
+                    ' The echoed value must equal the requested one in NumericUpDown1. A
+                    ' different value throws, and the Catch handles that.
                     temp = temp + CInt(ricevuto)
 
                     'invece di ricavare un eventuale errore dalla comunicazione 
                     'ci aspettiamo che il puntatore paginaDati 
                     'letto dal datalogger sia uguale a quello richiesto
+
+                    If temp <> NumericUpDown1.Value Then
+                        Throw New InvalidOperationException("Echoed sector differs from requested sector")
+                    End If
 
                     NumericUpDown1.Value = temp
 
@@ -207,6 +211,7 @@ Public Class Form_ScanSD
 
                 Catch ex As Exception
                     errore_comunicazione = 1
+                    porta_com_selezionata = ""
 
                     ' controllo shows the echo bytes received so far, for example "0 - 0 - 5 -
                     ' 20".
@@ -331,6 +336,7 @@ Chiusura:
 
                 Catch ex As Exception
                     erroreusb = 1
+                    porta_com_selezionata = ""
                     MessageBox.Show("USB communication error", "USB", MessageBoxButtons.OK)
                 End Try
             End Using
