@@ -32,11 +32,11 @@ Public Class Form_Valori
 
         ' If the saved top-left corner is outside every screen's working area, the form falls back
         ' to being centered on the screen.
-        If Not IsFormOnScreen(Me) Then
-            Me.StartPosition = FormStartPosition.CenterScreen
-        End If
         If My.Settings.FormValori_Width > 100 Then Me.Width = My.Settings.FormValori_Width
         If My.Settings.FormValori_Height > 100 Then Me.Height = My.Settings.FormValori_Height
+        If Not IsFormOnScreen(Me) Then
+            Me.CenterToScreen()
+        End If
 
         ' The order matters. The columns must exist before the saved widths are matched against
         ' the column count, and before the rows fill cells by column name.
