@@ -378,7 +378,7 @@ Public Class Form_WIFI
             ' Also reached when Disconnetti closes the reader during a pending read, so
             ' Disconnetti can run twice; it only clears the flag, closes the objects and resets
             ' the UI, so the second call ends in the same state.
-            Me.Invoke(Sub() Disconnetti())
+            If Not Me.IsDisposed AndAlso Me.IsHandleCreated Then Me.Invoke(Sub() Disconnetti())
         End Try
     End Sub
 
