@@ -82,6 +82,7 @@ Public Class Form_XYGraph
             Dim startIdx As Integer = CInt(Math.Floor(minTime * samplingRate))
             Dim endIdx As Integer = CInt(Math.Ceiling(maxTime * samplingRate))
             If startIdx < 0 Then startIdx = 0
+            If endIdx < 0 Then endIdx = 0
             ' The end is clamped to the last sample; with start 500 on a 400-sample array, endIdx
             ' becomes 399 and the next check moves startIdx to 399, leaving one point.
             If endIdx >= arrayX.Length Then endIdx = arrayX.Length - 1
