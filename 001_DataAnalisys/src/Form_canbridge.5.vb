@@ -361,6 +361,7 @@ uscita_1:
                         End If
                         ToolStripProgressBar1.Value = 0
                         ToolStripLabel1.Text = "Sending configuration..."
+                        Me.Enabled = False
                         For i = 0 To 3
                             ' The bar moves in steps of 25: i = 0 gives 100 - 3*25 = 25, i = 1
                             ' gives 50, i = 2 gives 75 and i = 3 gives 100.
@@ -396,6 +397,7 @@ uscita_1:
         End If
 uscita_1:
         serialPort1.Close()  'chiude la porta seriale
+        Me.Enabled = True
         If errore = 0 Then
             MessageBox.Show("Configuration sent succesfully", "Firmware", MessageBoxButtons.OK)
         Else
@@ -613,7 +615,7 @@ uscita_1:
                             numero = numero * 256
                             numero = numero + CDbl(risultato)
                             If numero > 0 Then
-                                dataset_numero(j) = numero 'numero del dataset da memorizzare nella posizione successiva
+                                dataset_numero(i) = numero 'numero del dataset memorizzato nella posizione del traccaiato
                                 j = j + 1
                             End If
                             dataset_numero(i) = numero
@@ -646,6 +648,8 @@ uscita_1:
                             If indirizzo > 0 Then
                                 dataset_indirizzo(i) = indirizzo 'memorizza indirizzo traccaiato in array
                                 j = j + 1
+                            Else
+                                dataset_indirizzo(i) = 0
                             End If
                             ToolStripProgressBar1.Value = i / 10
                             My.Application.DoEvents()
