@@ -522,7 +522,7 @@ Partial Public Class Form_graphs
                     ' --- GESTIONE CANALE 0 (LAT) ---
                     If channel_setting(0) Then
                         ' Controllo rigoroso anti-zero e anti-null-island per la media iniziale
-                        If CANvData(0, i) <> 0 And CANvData(0, i) <= 180 And CANvData(0, i) > -180 Then
+                        If CANvData(0, i) <> 0 And CANvData(0, i) <= 90 And CANvData(0, i) > -90 Then
                             sum_lat += CANvData(0, i)
                             count_lat += 1
                         End If
@@ -530,7 +530,7 @@ Partial Public Class Form_graphs
 
                     ' --- GESTIONE CANALE 1 (LON) ---
                     If channel_setting(1) Then
-                        If CANvData(1, i) <> 0 And CANvData(1, i) <= 90 And CANvData(1, i) > -90 Then
+                        If CANvData(1, i) <> 0 And CANvData(1, i) <= 180 And CANvData(1, i) > -180 Then
                             sum_lon += CANvData(1, i)
                             count_lon += 1
                         End If

@@ -327,6 +327,19 @@ Public Class GraphsTests
     End Sub
 
     <Fact>
+    Public Sub GpsFilter_KeepsALongitudeEastOf90Degrees()
+        Dim ch = Track(30, 0, 1)
+        For i = 0 To 29 : ch(1, i) += 130 : Next
+        Dim file = WriteDat("east", ch)
+        Ui.Run(Sub()
+                   Using g As New Form_graphs()
+                       g.ImportaDatiDaFileDat(file, "A")
+                       Assert.Equal(CDbl(ch(1, 10)), g.Logger_Data_a.Samples(10).GPS(1))
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LapDetection_OffWithoutTriggerAndRearmedAfterAThirdOfTheLapDistance()
         DataAnalisys.My.MySettings.Default.gps_trigger_radius = "0"
         Dim index = Path.Combine(Folder, "trackA", "LapTimeIndex.xml")
