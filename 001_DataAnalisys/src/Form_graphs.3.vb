@@ -348,7 +348,7 @@ Partial Public Class Form_graphs
         End With
 
         ' Ottimizza la visualizzazione se sono presenti molti punti
-        TChart1.Page.MaxPointsPerPage = dataset_a.Samples.Count - 1
+        TChart1.Page.MaxPointsPerPage = dataset_a.Samples.Count
 
     End Sub
 
