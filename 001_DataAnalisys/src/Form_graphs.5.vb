@@ -369,7 +369,7 @@ Partial Public Class Form_graphs
                 config.Channels = listaCanali ' Usa la lista corrente che include le palette rotate
 
                 ' Serializza in XML
-                Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(ChannelsConfig))
+                Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(Form_channels.ChannelsConfiguration))
                 Using writer As New StreamWriter(nomeFileChSetting)
                     serializer.Serialize(writer, config)
                 End Using
