@@ -48,7 +48,7 @@ Partial Public Class Form_graphs
 				' rectangle.
 				Dim xsA As Double() = {inizioA, fineA, fineA, inizioA}
 				Dim ysA As Double() = {yMin, yMin, yMax, yMax}
-				Dim coloreA As ScottPlot.Color = ScottPlot.Color.FromColor(OttieniColoreDaStringa(My.Settings.colorDatasetA)).WithAlpha(200.0)
+				Dim coloreA As ScottPlot.Color = ScottPlot.Color.FromColor(OttieniColoreDaStringa(My.Settings.colorDatasetA)).WithAlpha(CByte(200))
 				Dim polyA As ScottPlot.Plottables.Polygon = FormsPlot2.Plot.Add.Polygon(xsA, ysA)
 				polyA.FillColor = coloreA
 				polyA.LineWidth = 0
@@ -67,7 +67,7 @@ Partial Public Class Form_graphs
 				fineB = Math.Max(0, Math.Min(durataB, fineB))
 				Dim xsB As Double() = {inizioB, fineB, fineB, inizioB}
 				Dim ysB As Double() = {yMin, yMin, yMax, yMax}
-				Dim coloreB As ScottPlot.Color = ScottPlot.Color.FromColor(OttieniColoreDaStringa(My.Settings.colorDatasetB)).WithAlpha(200.0)
+				Dim coloreB As ScottPlot.Color = ScottPlot.Color.FromColor(OttieniColoreDaStringa(My.Settings.colorDatasetB)).WithAlpha(CByte(200))
 				Dim polyB As ScottPlot.Plottables.Polygon = FormsPlot2.Plot.Add.Polygon(xsB, ysB)
 				polyB.FillColor = coloreB
 				polyB.LineWidth = 0
