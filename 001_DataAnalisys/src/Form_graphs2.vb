@@ -237,8 +237,8 @@ Public Class Form_graphs2
             ' Each data row carries three consecutive samples, hence three columns per row.
             Dim fattore_espansione As Integer = 3
             Dim campioni_totali As Integer = righeDati * fattore_espansione
-            ' Rows that are later skipped leave their three columns at zero, so these arrays can
-            ' be longer than the T samples copied into LoggerData.
+            ' These arrays are sized for every row and are cut back to the T decoded samples
+            ' before being published.
             Dim Array_fill(38, campioni_totali - 1) As Single
             Dim campionamento(campioni_totali - 1) As Single
             ' Header fields 20 to 57 are the 38 channel rate codes and fields 96 to 101 are the
@@ -297,8 +297,12 @@ Public Class Form_graphs2
                     T += 1
                 Next
             Next
-            ' Published before LoggerData is rebuilt, so the plot and cursor code see the full raw
-            ' arrays, including any zero-filled trailing columns.
+            ' Published before LoggerData is rebuilt, so the plot and cursor code see the raw
+            ' arrays, trimmed to the T decoded samples when any were decoded.
+            If T > 0 AndAlso T < campioni_totali Then
+                ReDim Preserve Array_fill(38, T - 1)
+                ReDim Preserve campionamento(T - 1)
+            End If
             SalvaDatiInArrayGlobali(campionamento, Array_fill, quale_dataset)
             If quale_dataset = "A" Then
                 Logger_Data_a.Samples.Clear()
@@ -486,11 +490,14 @@ Public Class Form_graphs2
 
                         ' Colore e Label
                         scatter.LegendText = targetRow.Label
-                        ' If FromHex throws for the stored string, the empty catch keeps the
-                        ' scatter's automatic colour.
+                        ' If FromHex throws for the stored string, the colour is read the same
+                        ' way as in the channel grid, so colour names also work.
                         Try
                             scatter.Color = ScottPlot.Color.FromHex(targetRow.Color)
-                        Catch : End Try
+                        Catch
+                            Dim coloreGriglia As System.Drawing.Color = GetColorFromString(targetRow.Color)
+                            scatter.Color = New ScottPlot.Color(coloreGriglia.R, coloreGriglia.G, coloreGriglia.B, coloreGriglia.A)
+                        End Try
                     Else
                         scatter.LegendText = "Ch " & CStr(ch)
                     End If
@@ -716,6 +723,7 @@ Public Class Form_graphs2
         Return 0.0
     End Function
     ' --- GESTIONE LISTA CANALI AVANZATA (DATAGRIDVIEW + TOOLTIP) ---
+    Private fontCanaleGrassetto As Drawing.Font = Nothing
     Public Sub PopolaGrigliaCanali(ByVal quale_dataset As String)
         ' Rebuilds the side table with one row per channel, showing the first raw sample of the
         ' chosen dataset, or "-" when that dataset is not loaded. Values are later updated in
@@ -775,8 +783,9 @@ Public Class Form_graphs2
             ' gives black.
             Dim chColorDraw As System.Drawing.Color = GetColorFromString(chColorStr)
             DataGridView1.Rows(r).Cells(0).Style.ForeColor = chColorDraw
-            ' A new bold Font is created for each of the 38 rows on every rebuild.
-            DataGridView1.Rows(r).Cells(0).Style.Font = New Drawing.Font(DataGridView1.Font, FontStyle.Bold)
+            ' One bold Font is created once and shared by all rows on every rebuild.
+            If fontCanaleGrassetto Is Nothing Then fontCanaleGrassetto = New Drawing.Font(DataGridView1.Font, FontStyle.Bold)
+            DataGridView1.Rows(r).Cells(0).Style.Font = fontCanaleGrassetto
         Next
 
         AdattaAltezzaDataGridView(DataGridView1)
