@@ -252,10 +252,10 @@ Partial Public Class Form_logger
                         If CheckBox2.Checked Then
                             ' Both exports read the same text and each follows its own checkbox. A
                             ' failure in either is caught below together with write errors.
-                            Esporta_dati_csv_motec(data_read_all_notti.ToString, Path.ChangeExtension(salvaFile.FileName, "_Motec.csv"))
+                            Esporta_dati_csv_motec(data_read_all_notti.ToString, Path.ChangeExtension(salvaFile.FileName, Nothing) & "_Motec.csv")
                         End If
                         If CheckBox3.Checked Then
-                            Esporta_dati_AEM(data_read_all_notti.ToString, Path.ChangeExtension(salvaFile.FileName, "_AEM.csv"))
+                            Esporta_dati_AEM(data_read_all_notti.ToString, Path.ChangeExtension(salvaFile.FileName, Nothing) & "_AEM.csv")
                         End If
                     Catch ex As Exception
                         MessageBox.Show("Error in saving: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)

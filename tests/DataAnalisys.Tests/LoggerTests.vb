@@ -262,7 +262,7 @@ Public Class LoggerTests
                    Ui.FileAnswers.Enqueue(dat)
                    logger.Button3.PerformClick()
                End Sub)
-        Dim aem As String = Path.Combine(work, "run._AEM.csv")
+        Dim aem As String = Path.Combine(work, "run_AEM.csv")
         Ui.Pump(Function() File.Exists(aem))
         Ui.Run(Sub()
                    Assert.Equal(100, logger.ProgressBar1.Value)
@@ -278,7 +278,7 @@ Public Class LoggerTests
         Next
         Assert.Equal("<channels/>", File.ReadAllText(Path.Combine(work, "run", "Channels_setting.xml")))
         Assert.True(File.Exists(Path.Combine(work, "run", "Channels_details.xml")))
-        Dim motec() As String = File.ReadAllLines(Path.Combine(work, "run._Motec.csv"))
+        Dim motec() As String = File.ReadAllLines(Path.Combine(work, "run_Motec.csv"))
         Assert.Equal("Format,MoTeC CSV File", motec(0))
         Assert.Equal("0.1000," & String.Join(",", Enumerable.Range(4, 34).Select(Function(c) Value(1, 0, c).ToString("G9", Globalization.CultureInfo.InvariantCulture))), motec(9))
         Assert.StartsWith("""Time"",""IMU Accel X""", File.ReadAllLines(aem)(0))
