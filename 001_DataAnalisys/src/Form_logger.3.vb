@@ -125,10 +125,10 @@ Partial Public Class Form_logger
         DataGridView7.Rows.Add(False, "GPS SPEED - STATUS", "501")
         DataGridView7.Rows.Add(False, "ACC_x - ACC_y - ACC_z", "502")
         DataGridView7.Rows.Add(False, "GYRO_x - GYRO_y - GYRO_z", "503")
-        DataGridView7.Rows.Add(False, "DIGITAL 1 - 2", "503")
-        DataGridView7.Rows.Add(False, "DIGITAL 3 - 4", "504")
-        DataGridView7.Rows.Add(False, "ANALOG 1 - 4", "505")
-        DataGridView7.Rows.Add(False, "ANALOG 5 - 8", "506")
+        DataGridView7.Rows.Add(False, "DIGITAL 1 - 2", "504")
+        DataGridView7.Rows.Add(False, "DIGITAL 3 - 4", "505")
+        DataGridView7.Rows.Add(False, "ANALOG 1 - 4", "506")
+        DataGridView7.Rows.Add(False, "ANALOG 5 - 8", "507")
 
         ' Called only after every grid has its rows, and with the whole form as the root.
         InizializzaTuttiIComboBox(Me)
