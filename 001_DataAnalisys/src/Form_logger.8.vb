@@ -228,7 +228,7 @@ chiudi_porta:
 						numeroDataset += stringa
 
 						If numeroDataset > 0 Then
-							dataset_numero(pos) = numeroDataset
+							dataset_numero(i) = numeroDataset
 							pos += 1
 						End If
 
@@ -641,19 +641,19 @@ chiudi_porta:
 					'---- export csv su file Mtec se richiesto
 					If CheckBox5.Checked = True Then
 						' Salvataggio del file con StringBuilder
-						Esporta_dati_csv_motec(csvBuilderMotec.ToString(), Path.ChangeExtension(saveFileDialog.FileName, "_Motec.csv"))
+						Esporta_dati_csv_motec(csvBuilderMotec.ToString(), Path.Combine(Path.GetDirectoryName(saveFileDialog.FileName), Path.GetFileNameWithoutExtension(saveFileDialog.FileName) & "_Motec.csv"))
 					End If
 
 					'---- export csv su file AEM se richiesto
 					If CheckBox4.Checked = True Then
 						' Salvataggio del file con StringBuilder
-						Esporta_dati_AEM(csvBuilderMotec.ToString(), Path.ChangeExtension(saveFileDialog.FileName, "_AEM.csv"))
+						Esporta_dati_AEM(csvBuilderMotec.ToString(), Path.Combine(Path.GetDirectoryName(saveFileDialog.FileName), Path.GetFileNameWithoutExtension(saveFileDialog.FileName) & "_AEM.csv"))
 					End If
 
 				Catch ex As Exception
 					' Any failure while writing the data file or the exports ends up here, and
-					' files already written stay on disk; Path.ChangeExtension adds its own
-					' period, so Run.dat gives Run._Motec.csv and Run._AEM.csv.
+					' files already written stay on disk; the suffix is appended to the name
+					' without its extension, so Run.dat gives Run_Motec.csv and Run_AEM.csv.
 					MessageBox.Show("Error in saving: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				End Try
 

@@ -3,7 +3,8 @@
  * 512-byte configuration pages, the dataset list and the download pointer. Its memory card is the
  * image file given to it, in the logger's SD layout: sector 1200 starts AA BB CC DD, then the last
  * written sector (big-endian); sectors 1200-1298 hold 125 big-endian start sectors each from byte
- * 12 (entries >= 1300 are datasets); each dataset is its sectors from its start. The real-time
+ * 12 (entries >= 1300 are datasets; the first 1000 entries are the logger's slots, listed with
+ * number slot + 1, or 0 where empty); each dataset is its sectors from its start. The real-time
  * values ("M") are the records of the newest dataset, played in turn.
  * It registers its pty as an FTDI adapter in DATASTUDIO_SERIAL_BY_ID (default
  * /tmp/datastudio-serial/by-id), where the program's port discovery finds it, and prints the pty.
@@ -57,21 +58,23 @@ static long be32(const unsigned char *p) { return (long)p[0] << 24 | p[1] << 16 
 
 static void be(unsigned char *p, long v, int n) { while (n--) p[n] = v & 0xFF, v >>= 8; }
 
-/* The datasets on the card (start sectors in table order, first 1000) and the last written sector. */
+/* The logger's 1000 dataset slots: the first 1000 table entries, each a start sector or 0 where the
+ * entry is below 1300. Returns 1 + the last slot in use; count is the datasets on the whole card. */
 static int datasets(long starts[1000], long *last, int *count)
 {
     unsigned char buf[512];
-    int n = 0;
+    int n = 0, slot = 0;
     *count = 0;
     sector(1200, buf);
     *last = (buf[0] == 0xAA && buf[1] == 0xBB && buf[2] == 0xCC && buf[3] == 0xDD) ? be32(buf + 4) : 0;
     if (erased) return 0;
     for (long s = 1200; s <= 1298; s++) {
         sector(s, buf);
-        for (int j = 0; j < 125; j++) {
+        for (int j = 0; j < 125; j++, slot++) {
             long start = be32(buf + 12 + 4 * j);
+            if (slot < 1000) starts[slot] = start < 1300 ? 0 : start;
             if (start < 1300) continue;
-            if (n < 1000) starts[n++] = start;
+            if (slot < 1000) n = slot + 1;
             (*count)++;
         }
     }
@@ -88,7 +91,7 @@ static void send_list(int with_starts)
         be(head, count > 65535 ? 65535 : count, 2);
         be(head + 2, last, 4);
         put(head, 6);
-        for (int i = 0; i < n; i++) be(out + 2 * i, i + 1, 2);
+        for (int i = 0; i < n; i++) be(out + 2 * i, starts[i] ? i + 1 : 0, 2);
         put(out, 2000);
     } else {
         for (int i = 0; i < n; i++) be(out + 4 * i, starts[i], 4);

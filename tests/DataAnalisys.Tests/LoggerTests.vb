@@ -293,6 +293,23 @@ Public Class LoggerTests
     End Sub
 
     <Fact>
+    Public Sub Scan_KeepsEachDatasetNumberWithItsStartAddress_AfterAnEmptySlot()
+        ' The first slot of the card's table is emptied, so the logger lists datasets 2 and 3.
+        Dim card As String = MakeCard(1, 2)
+        Dim image() As Byte = File.ReadAllBytes(card)
+        Array.Copy(image, 1200 * 512 + 12, image, 1200 * 512 + 16, 8)
+        CardImage.Put(image, 1200 * 512 + 12, BitConverter.GetBytes(0))
+        File.WriteAllBytes(card, image)
+        StartLogger(card)
+        OpenLogger(Function(f) f.Button2)
+        Ui.Run(Sub()
+                   logger.Button4.PerformClick()
+                   Assert.Equal({"Dataset Nr.00003", "Dataset Nr.00002"}, logger.ListBox1.Items.Cast(Of String)())
+                   Assert.Contains("Dataset Nr.000002,  Start address: 001300, Dimension: 00002.5 Kbyte, Sectors: 00005", logger.TextBox5.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Download_AsksAgainForASectorCutShort()
         StartLogger(MakeCard(6), "-l", "3")
         OpenLogger(Function(f) f.Button2)

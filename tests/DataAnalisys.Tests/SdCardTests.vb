@@ -90,7 +90,7 @@ Public Class SdCardTests
     Public Sub Download_WritesTheDatTheChannelFilesAndBothCsvExports()
         Dim image = TwoDatasetCard()
         Dim dat = Path.Combine(Folder, "run1.dat")
-        For Each f In {dat, Path.Combine(Folder, "run1._Motec.csv"), Path.Combine(Folder, "run1._AEM.csv")}
+        For Each f In {dat, Path.Combine(Folder, "run1_Motec.csv"), Path.Combine(Folder, "run1_AEM.csv")}
             If IO.File.Exists(f) Then IO.File.Delete(f)
         Next
         Ui.Messages.Clear()
@@ -112,8 +112,8 @@ Public Class SdCardTests
         Assert.Equal(7, lines.Length)
         Assert.StartsWith("83,68,84,69,83,84,0,", lines(1))
         Assert.Equal(512, lines(6).Split(","c).Length)
-        Assert.Equal("0.1000,1.5,1", IO.File.ReadAllLines(Path.Combine(Folder, "run1._AEM.csv"))(2))
-        Assert.Contains("0.6000,9,6", IO.File.ReadAllLines(Path.Combine(Folder, "run1._Motec.csv")))
+        Assert.Equal("0.1000,1.5,1", IO.File.ReadAllLines(Path.Combine(Folder, "run1_AEM.csv"))(2))
+        Assert.Contains("0.6000,9,6", IO.File.ReadAllLines(Path.Combine(Folder, "run1_Motec.csv")))
         Assert.True(IO.File.Exists(Path.Combine(Folder, "run1", "Channels_setting.xml")))
     End Sub
 
