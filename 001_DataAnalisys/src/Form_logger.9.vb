@@ -129,7 +129,7 @@ Partial Public Class Form_logger
                 If registrare_un_canale_frame(i) Then
                     ' The degree sign is turned into "deg" here because the ASCII writer could not
                     ' keep it.
-                    Dim unita_corretta = unita_misura(i).Replace("°", "deg")
+                    Dim unita_corretta = If(unita_misura(i), "").Replace("°", "deg")
                     writer.Write($",""{unita_corretta}""")
                 End If
             Next
