@@ -34,6 +34,10 @@ Public Class Form_virtualchannels
     ''' handlers do not write those same values back or refresh the list item during the fill.
     ''' </summary>
     Dim isSelecting As Boolean = False
+    ' True when an existing channel file could not be read, so saving asks before overwriting it.
+    Dim loadFailed As Boolean = False
+    ' True when the last call to SaveToXML wrote the file.
+    Dim saveSucceeded As Boolean = False
 
     ' Load Form : Load the file from XML file
     Private Sub Form_virtualchannels_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -91,8 +95,11 @@ Public Class Form_virtualchannels
     Private Sub btn_add_Click(sender As Object, e As EventArgs) Handles btn_add.Click
         ' Set next progressive id channelID (not so useful)
         Dim channelNum As Integer = VChannelsList.Count + 1
-        ' The number comes from the current count, not from the highest existing ID. With three
-        ' channels, the new ID is "@VCH4".
+        While VChannelsList.Exists(Function(c) c.ID = "@VCH" & channelNum.ToString())
+            channelNum += 1
+        End While
+        ' The number starts from the current count and skips any ID already in use. With three
+        ' channels @VCH1 to @VCH3, the new ID is "@VCH4".
         Dim defaultID As String = "@VCH" & channelNum.ToString()
         Dim newChannel As New VirtualChannel(defaultID, "new_channel")
         ' Adding through the BindingSource updates both the list box and VChannelsList.
@@ -120,9 +127,8 @@ Public Class Form_virtualchannels
 
     Private Sub btn_save_Click(sender As Object, e As EventArgs) Handles btn_save.Click
         SaveToXML()
-        ' The form closes even when SaveToXML has shown an error, because that error is handled
-        ' inside SaveToXML.
-        Me.Close()
+        ' The form stays open when SaveToXML fails or is cancelled, so unsaved edits are kept.
+        If saveSucceeded Then Me.Close()
     End Sub
 
     Private Sub btn_check_Click(sender As Object, e As EventArgs) Handles btn_check.Click
@@ -197,12 +203,17 @@ Public Class Form_virtualchannels
 
     ' Save to XML
     Private Sub SaveToXML()
+        saveSucceeded = False
+        If loadFailed AndAlso MessageBox.Show("The existing channel file could not be read. Overwrite it with the current list?",
+            "Confirm save", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes Then Return
         Try
             Dim serializer As New XmlSerializer(GetType(List(Of VirtualChannel)))
             ' StreamWriter overwrites any existing file with the full current list.
             Using writer As New StreamWriter(XMLFilePath)
                 serializer.Serialize(writer, VChannelsList)
             End Using
+            saveSucceeded = True
+            loadFailed = False
         Catch ex As Exception
             MessageBox.Show("Error while saving: " & ex.Message)
         End Try
@@ -221,8 +232,9 @@ Public Class Form_virtualchannels
                 End Using
             Catch ex As Exception
                 MessageBox.Show("Error loading XML: " & ex.Message)
-                ' After a failed load the list is empty, and a later SAVE writes that empty list
-                ' over the file.
+                ' After a failed load the list is empty, and a later SAVE asks before writing
+                ' that list over the file.
+                loadFailed = True
                 VChannelsList = New List(Of VirtualChannel)()
             End Try
         Else

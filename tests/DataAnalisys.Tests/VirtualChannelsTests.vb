@@ -91,4 +91,25 @@ Public Class VirtualChannelsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Editor_AChannelAddedAfterADeleteGetsAnUnusedId()
+        If File.Exists(xmlFile) Then File.Delete(xmlFile)
+        Try
+            Ui.Run(Sub()
+                       DataAnalisys.My.MyProject.Forms.Form_graphs.VirtualChannelsToolStripMenuItem.PerformClick()
+                       Dim editor = DataAnalisys.My.MyProject.Forms.Form_virtualchannels
+                       editor.btn_add.PerformClick()
+                       editor.btn_add.PerformClick()
+                       editor.lst_VirtualChannels.SelectedIndex = 0
+                       Ui.MessageAnswer = DialogResult.Yes
+                       editor.btn_delete.PerformClick()
+                       editor.btn_add.PerformClick()
+                       Assert.Equal({"@VCH2 - new_channel", "@VCH3 - new_channel"}, editor.lst_VirtualChannels.Items.Cast(Of Object)().Select(Function(item) editor.lst_VirtualChannels.GetItemText(item)))
+                       editor.Close()
+                   End Sub)
+        Finally
+            Ui.MessageAnswer = DialogResult.OK
+        End Try
+    End Sub
+
 End Class
