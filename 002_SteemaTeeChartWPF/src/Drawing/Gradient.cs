@@ -6,7 +6,7 @@
  * Direction picks a RadialGradientBrush or a LinearGradientBrush, UseStandardGradient picks fixed
  * or user-set brush modes, and GradientStops supplies the colours, rebuilt from StartColor,
  * MiddleColor and EndColor when UseStandardGradient is false. With Utils.UseCaches on, brushes
- * live in a static dictionary keyed by GetHashCode, and Clone goes through CopyTo.
+ * live in static dictionaries keyed by hash codes, and Clone goes through CopyTo.
  */
 namespace Steema.TeeChart.WPF.Drawing;
 
@@ -114,7 +114,7 @@ public class Gradient : TeeWPFBase, IGradient
         grb._middleColor = this._middleColor;
         grb.RadiusY = this._radiusY;
         grb.RadiusX = this._radiusX;
-        grb._gradientStops = this._gradientStops;
+        grb._gradientStops = this._gradientStops?.Clone();
     }
 
     /// <summary>
@@ -196,8 +196,8 @@ public class Gradient : TeeWPFBase, IGradient
     {
         get { return _angle; }
         // Only the DrawingBrush overloads that take a Size or Rect pass Angle to the brush; the
-        // parameterless DrawingBrush never reads it. In GetHashCode a value above zero replaces
-        // direction, points and transparency in the hash.
+        // parameterless DrawingBrush never reads it. In GetHashCode a value above zero
+        // is folded into the hash alongside direction, points and transparency.
         set { SetProperty(ref _angle, value); }
     }
 
@@ -841,16 +841,14 @@ public class Gradient : TeeWPFBase, IGradient
                     break;
 
                 default:
-                    // A positive angle hashes only angle and stops, matching what the Size and
-                    // Rect overloads of DrawingBrush use. Otherwise direction, points and
+                    // A positive angle is folded in first. Then direction, points and
                     // transparency go in, plus the three modes in non-standard mode. Reading
                     // GradientStops here rebuilds colour-driven stops as a side effect.
                     if (Angle > 0)
                         hash = Utils.GetHashCode(hash, Angle, GradientStops);
-                    else
-                        hash = UseStandardGradient
-                            ? Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, GradientStops)
-                            : Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, MappingMode, InterpolationMode, WrapMode, GradientStops);
+                    hash = UseStandardGradient
+                        ? Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, GradientStops)
+                        : Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, MappingMode, InterpolationMode, WrapMode, GradientStops);
                     break;
             }
             return hash;
@@ -871,10 +869,9 @@ public class Gradient : TeeWPFBase, IGradient
                 default:
                     if (Angle > 0)
                         hash = Utils.GetHashCode(hash, Angle, GradientStops);
-                    else
-                        hash = UseStandardGradient
-                            ? Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, GradientStops)
-                            : Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, MappingMode, InterpolationMode, WrapMode, GradientStops);
+                    hash = UseStandardGradient
+                        ? Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, GradientStops)
+                        : Utils.GetHashCode(hash, Direction, StartPoint, EndPoint, Transparency, MappingMode, InterpolationMode, WrapMode, GradientStops);
                     break;
             }
             return hash;
@@ -886,6 +883,11 @@ public class Gradient : TeeWPFBase, IGradient
     /// and never removed here, and gradients with equal hashes receive the same brush object.
     /// </summary>
     private static readonly Dictionary<int, Brush> s_cacheGradient = [];
+
+    /// <summary>
+    /// Brushes built from stops and angle by the Size and Rect overloads of DrawingBrush.
+    /// </summary>
+    private static readonly Dictionary<int, Brush> s_cacheAngleGradient = [];
 
     /// <summary>
     /// Sets the StartPoint and EndPoint from the Direction.
@@ -1152,17 +1154,18 @@ public class Gradient : TeeWPFBase, IGradient
             rect.Width = 1;
         if (rect.Height < 1)
             rect.Height = 1;
-        // The key is the same GetHashCode the parameterless overload uses, so both overloads share
-        // entries in s_cacheGradient.
+        // The key folds only angle and stops, and entries are kept apart from those of the
+        // parameterless overload.
         if (Utils.UseCaches)
         {
-            if (!s_cacheGradient.TryGetValue(GetHashCode(), out Brush value))
+            int hashCode = Utils.GetHashCode(-1, Angle, GradientStops);
+            if (!s_cacheAngleGradient.TryGetValue(hashCode, out Brush value))
             {
                 // WPF's LinearGradientBrush(stops, angle) constructor takes the angle in degrees,
                 // with 0 running left to right across the bounding box. Direction, points,
                 // transparency and the three modes are not applied on this path.
                 value = new LinearGradientBrush(GradientStops, Angle);
-                s_cacheGradient.Add(GetHashCode(), value);
+                s_cacheAngleGradient.Add(hashCode, value);
             }
             return value;
         }
