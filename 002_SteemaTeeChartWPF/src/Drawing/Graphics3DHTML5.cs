@@ -80,11 +80,11 @@ namespace Steema.TeeChart.WPF.Drawing
 			// FontDPI() returning 2 gives size="10".
 			size=Utils.Round(Font.Size/this.FontDPI());
 			AddToStream("<FONT"+GetFontStyles()+" size=\""+size.ToString()+
-				"\" face=\""+System.Net.WebUtility.HtmlEncode(Font.Name)+"\" ");
+				"\" face=\""+System.Net.WebUtility.HtmlEncode(Font.Name)+"\">");
 			// The text is HTML-encoded before it is inserted, so characters such as < and & cannot
-			// open markup. The position comes from PointToStr, offset 2 units down.
-			AddToStream("<div style=\"position:absolute; left:"+System.Net.WebUtility.HtmlEncode(text)+
-				";top:"+PointToStr(x,y+2)+";visibility:visible;font-weight:normal\"></FONT></font>");
+			// open markup. The position comes from x and y, offset 2 units down.
+			AddToStream("<div style=\"position:absolute; left:"+FloatToStr(x)+
+				"px;top:"+FloatToStr(y+2)+"px;visibility:visible;font-weight:normal\">"+System.Net.WebUtility.HtmlEncode(text)+"</div></FONT></font>");
 		}
 
 
@@ -99,7 +99,7 @@ namespace Steema.TeeChart.WPF.Drawing
 			if(Font.Bold)
 				res+=" style=\"font-weight:bold\"";
 			if(Font.Italic)
-				res+=" italic=false";
+				res=res==""?" style=\"font-style:italic\"":res.Insert(res.Length-1,";font-style:italic");
 			return res;
 		}
 
@@ -173,9 +173,8 @@ namespace Steema.TeeChart.WPF.Drawing
 		{
 			if(Pen.Visible)
 			{
-				AddToStream("<!-- ChartPen -->"
-					+".ChartPen { background-color:#" + GetHexa (Pen.Color) + "}"); 
-				AddToStream("<!-- ChartPen width-->"+".ChartPen { width:"+Pen.Width.ToString()+"}"); 
+				AddToStream("ctx.strokeStyle=\""+GetHexa(Pen.Color)+"\";");
+				AddToStream("ctx.lineWidth="+FloatToStr(Pen.Width)+";");
 			}
 		}
 
@@ -191,6 +190,7 @@ namespace Steema.TeeChart.WPF.Drawing
 			AddToStream("<!-- Cursor Classes -->\n");
 			AddToStream(".cr {Z-INDEX: 1;} \n");
 			AddToStream(".cr A {Z-INDEX: 1;}\n");
+			AddToStream("</style>\n");
 		}
 
 		/// <summary>
@@ -254,13 +254,13 @@ namespace Steema.TeeChart.WPF.Drawing
 		private string GetHexa(Color gr)
 		{
 			string res="";
-			// A is a byte, so this branch covers alpha 1 to 255 and writes rgb without alpha. Only
-			// A == 0 reaches rgba, where 1-0.01*0 gives "1.000000".
-			if(gr.A>0)
+			// A is a byte; only alpha 255 takes this branch and writes rgb without alpha. Any lower
+			// alpha reaches rgba as A/255, so A == 0 gives "0.000000".
+			if(gr.A==255)
 				res="rgb("+gr.R.ToString()+","+gr.G.ToString()+","+gr.B.ToString()+")";
 			else
 				res="rgba("+gr.R.ToString()+","+gr.G.ToString()+","+gr.B.ToString()+","+
-					FloatToStr(1-0.01*gr.A)+")";
+					FloatToStr(gr.A/255.0)+")";
 			return res;
 		}
 
@@ -270,7 +270,7 @@ namespace Steema.TeeChart.WPF.Drawing
 		/// </summary>
 		private String Rect2String(double left, double top, double width, double height)
 		{
-			return left.ToString()+","+top.ToString()+","+width.ToString()+","+height.ToString();
+			return FloatToStr(left)+","+FloatToStr(top)+","+FloatToStr(width)+","+FloatToStr(height);
 		}
 
 		public override void ShowImage(DrawingContext g)
@@ -298,10 +298,10 @@ namespace Steema.TeeChart.WPF.Drawing
 				if(Pen.Visible)
 				{
 					Rect rect=UtilsWPF.FromLTRB(x1,y1,x2,y2);
-					// The radius is the larger half-dimension, and scale(1, Height/Width) then
-					// flattens the circle. For (0,0)-(100,50): translate(50,25), radius 50, scale
+					// The radius is half the width, and scale(1, Height/Width) then
+					// fits the circle to the height. For (0,0)-(100,50): translate(50,25), radius 50, scale
 					// 0.5, which gives a 100×50 outline.
-					double Radius=rect.Width<rect.Height?rect.Height/2:rect.Width/2;
+					double Radius=rect.Width/2;
 					// save and restore keep the translate and scale from affecting the statements
 					// that follow.
 					AddToStream("ctx.save();");
@@ -311,7 +311,7 @@ namespace Steema.TeeChart.WPF.Drawing
 					{
 						AddToStream("ctx.scale(1,"+FloatToStr(rect.Height/rect.Width)+");");
 					}
-					AddToStream("ctx.BeginPath();");
+					AddToStream("ctx.beginPath();");
 					// The end angle is start plus sweep, in radians. For example, startAngle 0
 					// with sweepAngle 90 gives 0.000000 to 1.570796, drawn clockwise (false).
 					AddToStream("ctx.arc(0,0,"+FloatToStr(Radius)+","+
@@ -321,7 +321,7 @@ namespace Steema.TeeChart.WPF.Drawing
 					if(Pen.Visible)
 					{
 						Set_Canvas_Pen();
-						AddToStream("ctx.Stroke(); ");
+						AddToStream("ctx.stroke(); ");
 					}
 					AddToStream("ctx.restore();");
 				}
@@ -435,7 +435,7 @@ namespace Steema.TeeChart.WPF.Drawing
 			// When the brush is hidden, nothing is written and the script keeps its previous
 			// fillStyle.
 			if(grb.Visible)
-				AddToStream("ctx.fillStyle=\"#"+GetHexa(grb.Color)+"\";");
+				AddToStream("ctx.fillStyle=\""+GetHexa(grb.Color)+"\";");
 		}
 		private void DoGradient(Gradient grb, Rect grc)
 		{
@@ -451,23 +451,23 @@ namespace Steema.TeeChart.WPF.Drawing
 						grc.Bottom, grb.StartColor,grb.EndColor);
 					break;
 				case GradientDirection.BottomTop:
-					SetGradient(0,grc.Top,0,grc.Bottom,grb.StartColor,grb.EndColor);
+					SetGradient(0,grc.Bottom,0,grc.Top,grb.StartColor,grb.EndColor);
 					break;
 				case GradientDirection.LeftRight:
 					SetGradient(grc.Left,grc.Top,grc.Right,
 						grc.Bottom,grb.StartColor,grb.EndColor);
 					break;
 				case GradientDirection.RightLeft:
-					SetGradient(grc.Left,0, grc.Right,0, grb.StartColor,grb.EndColor);
+					SetGradient(grc.Right,0, grc.Left,0, grb.StartColor,grb.EndColor);
 					break;
 				default:
 					SetGradient(grc.Right, grc.Top, grc.Left, 
 						grc.Bottom, grb.StartColor,grb.EndColor);
 					break;
 			}
-			// Writes the counter's current value, which SetGradient just raised, as the fillStyle
-			// assignment.
-			AddToStream("ctx.fillStyle="+counter.ToString()+";");
+			// Assigns gradient_N, named from the counter value SetGradient just raised, as the
+			// fillStyle.
+			AddToStream("ctx.fillStyle=gradient_"+counter.ToString()+";");
 		}
 		
 		private void SetGradient(double x0, double y0, double x1, double y1, Color col0, Color col1)
