@@ -214,7 +214,7 @@ namespace Steema.TeeChart.WPF.Drawing
                 using (XGraphics q = CreateGraphics())
                 {
                     Rect r = UtilsWPF.FromLTRB(x1, y1, x2, y2);
-                    q.DrawEllipse(GetPen(Pen), GetBrush(Brush, r), ToXRect(r));
+                    q.DrawEllipse(GetBrush(Brush, r), ToXRect(r));
                 }
             }
         }
@@ -262,6 +262,11 @@ namespace Steema.TeeChart.WPF.Drawing
                             GetBrush(Brush, PolygonBounds(p.Select(static pt => new System.Windows.Point(pt.X, pt.Y)).ToArray())),
                             p.Select(static pt => new XPoint(pt.X, pt.Y)).ToArray(), XFillMode.Winding);
                 }
+                else
+                {
+                    using (XGraphics q = CreateGraphics())
+                        q.DrawPolygon(GetPen(Pen), p.Select(static pt => new XPoint(pt.X, pt.Y)).ToArray());
+                }
             }
             else if (Brush.Visible)
             {
@@ -283,6 +288,11 @@ namespace Steema.TeeChart.WPF.Drawing
                 {
                     using (XGraphics q = CreateGraphics())
                         q.DrawPolygon(GetPen(Pen), GetBrush(Brush, PolygonBounds(p)), p.Select(static pt => new XPoint(pt.X, pt.Y)).ToArray(), XFillMode.Winding);
+                }
+                else
+                {
+                    using (XGraphics q = CreateGraphics())
+                        q.DrawPolygon(GetPen(Pen), p.Select(static pt => new XPoint(pt.X, pt.Y)).ToArray());
                 }
             }
             else if (Brush.Visible)
