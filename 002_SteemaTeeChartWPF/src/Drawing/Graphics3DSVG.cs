@@ -169,7 +169,7 @@ namespace Steema.TeeChart.WPF.Drawing
             {
                 // The legend is added only on the stream path, and only when the chart has at
                 // least one series.
-                if (Enhanced.Active)
+                if (Enhanced != null && Enhanced.Active)
                 {
                     if (Chart.Series.Count > 0)
                     {
@@ -493,11 +493,11 @@ namespace Steema.TeeChart.WPF.Drawing
             //-- transparency
             if (!isLine)
             {
-                // Transparency is scaled to a decimal: a value of 40 gives fill-opacity 0.40. A
+                // Transparency is converted to an opacity: a value of 40 gives fill-opacity 0.60. A
                 // hidden brush with no transparency gets fill-opacity 0.
                 if (Brush.Transparency > 0)
                 {
-                    decimal transparency = ((decimal)(Brush.Transparency) * 0.01m);
+                    decimal transparency = ((decimal)(100 - Brush.Transparency) * 0.01m);
                     svga.Add(new XAttribute("fill-opacity", (decimal)transparency));
                 }
                 else if (!Brush.Visible)
@@ -567,7 +567,7 @@ namespace Steema.TeeChart.WPF.Drawing
             FillStyle(svga, false);
 
             // Each point is written as "x,y " with a trailing space, e.g. "0,0 10,0 10,10 ".
-            svga.Add(new XAttribute("points", string.Concat(p.Select(point => $"{point.X},{point.Y} "))));
+            svga.Add(new XAttribute("points", string.Concat(p.Select(point => FormattableString.Invariant($"{point.X},{point.Y} ")))));
   
             _svgroot.Add(new XElement(_nsSVG + "aPolygon", svga));
         }
@@ -674,7 +674,7 @@ namespace Steema.TeeChart.WPF.Drawing
                 new XAttribute("x", x),
                 new XAttribute("y", y),
                 new XAttribute("fill", "#000000"),
-                new XAttribute("style", GetPaintStyleSVG(false, false, aBrush))
+                new XAttribute("style", GetPaintStyleSVG(false, false, aBrush) ?? string.Empty)
             };
 
             AddFontStyle(svga);
@@ -818,7 +818,7 @@ namespace Steema.TeeChart.WPF.Drawing
 
         /// <summary>
         /// Matches MarksTip by exact type, so subclasses are skipped. A tool tied to a series
-        /// selects elements whose class contains "Series" plus its one-based index, e.g. "Series1"
+        /// selects elements whose class has a part equal to "Series" plus its one-based index, e.g. "Series1"
         /// for the first series.
         /// </summary>
         private void UpdateToolAnimations()
@@ -836,7 +836,7 @@ namespace Steema.TeeChart.WPF.Drawing
                     {
                         ToolMarksTip(_svgroot.Descendants()
                             .Where(n => n.Attribute("class") != null &&
-                             n.Attribute("class").Value.Contains($"Series{Chart.Series.IndexOf(series) + 1}")), markTool);
+                             n.Attribute("class").Value.Split('_').Contains($"Series{Chart.Series.IndexOf(series) + 1}")), markTool);
                     }
                     else
                     {
@@ -864,11 +864,11 @@ namespace Steema.TeeChart.WPF.Drawing
                 var el = currentElement.DescendantsAndSelf()
                                 .Select(x => x.Attribute("class").Value.Split('_')).First();
 
-                // The last part is the point index and the seventh character of the second part is
+                // The last part is the point index and the second part from its seventh character on is
                 // the one-based series number: class "X_Series2_5" gives series 2, point 5 and
                 // Chart[1]. Non-numeric parts make Convert throw.
                 var index = Convert.ToInt32(el.Last());
-                var seriesID = Convert.ToInt32(el[1].Substring(6, 1));
+                var seriesID = Convert.ToInt32(el[1].Substring(6));
 
                 currentElement.Add(new XElement(_nsSVG + "animate", markTool.MarksTipText(Chart[seriesID - 1], index)));
             }
