@@ -26,8 +26,8 @@ namespace Steema.TeeChart.WPF.Drawing
     /// </summary>
     int doublebuffer;
     /// <summary>
-    /// Holds the Enabled flag of the most recent BeginEntity; EndEntity reads it to decide whether
-    /// to pop.
+    /// Holds the Enabled flag of the BeginEntity entered at depth 1; EndEntity reads it to decide
+    /// whether to pop.
     /// </summary>
     bool animateEntity;
     /// <summary>
@@ -271,7 +271,8 @@ namespace Steema.TeeChart.WPF.Drawing
     {
       // Animation is set up only for the entity entered at depth 1. The transform is pushed first
       // and the opacity second, and EndEntity pops them in reverse.
-      animateEntity = transform.Enabled;
+      if (doublebuffer == 1)
+        animateEntity = transform.Enabled;
       if (animateEntity)
       {
         if (doublebuffer == 1)
