@@ -161,7 +161,7 @@ namespace Steema.TeeChart.WPF.Export
 
         protected override BitmapEncoder GetEncoder()
         {
-            return new JpegBitmapEncoder();
+            return new JpegBitmapEncoder { QualityLevel = _quality };
         }
 
         public override string FilterFiles()
