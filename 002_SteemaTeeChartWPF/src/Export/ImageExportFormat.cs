@@ -266,7 +266,7 @@ namespace Steema.TeeChart.WPF.Export
         {
             // The depth picks the indexed format: up to 2 gives Indexed1, 3 to 16 gives Indexed4,
             // and above 16 gives Indexed8. For example, 16 yields Indexed4 and 17 yields Indexed8.
-            // The palette is then read from a 1 by 1 bitmap at 96 DPI.
+            // The palette is then the predefined palette whose size matches that format.
             PixelFormat format = PixelFormats.Indexed1;
 
             if (depth > 2)
@@ -275,7 +275,10 @@ namespace Steema.TeeChart.WPF.Export
             if (depth > 16)
                 format = PixelFormats.Indexed8;
 
-            return new RenderTargetBitmap(1, 1, 96, 96, format).Palette;
+            if (format == PixelFormats.Indexed1)
+                return BitmapPalettes.BlackAndWhite;
+
+            return (format == PixelFormats.Indexed4) ? BitmapPalettes.Halftone8 : BitmapPalettes.Halftone256;
         }
 
         internal static void ToFormat(ref BitmapSource bitmap)
