@@ -71,10 +71,10 @@ namespace Steema.TeeChart.WPF.Export
         private void UpdateDimensions()
         {
             if (Width == 0)
-                Width = ((FrameworkElement)Chart).Width;
+                Width = double.IsNaN(((FrameworkElement)Chart).Width) ? ((FrameworkElement)Chart).ActualWidth : ((FrameworkElement)Chart).Width;
 
             if (Height == 0)
-                Height = ((FrameworkElement)Chart).Height;
+                Height = double.IsNaN(((FrameworkElement)Chart).Height) ? ((FrameworkElement)Chart).ActualHeight : ((FrameworkElement)Chart).Height;
         }
 
         /// <summary>
@@ -249,6 +249,7 @@ namespace Steema.TeeChart.WPF.Export
         /// </summary>
         private static void OnNewDocument(TChart c, PdfPage p, Rect rect)
         {
+            bool oldAutoRepaint = c.AutoRepaint;
             c.AutoRepaint = false;
 
             try
@@ -270,7 +271,7 @@ namespace Steema.TeeChart.WPF.Export
             }
             finally
             {
-                c.AutoRepaint = true;
+                c.AutoRepaint = oldAutoRepaint;
             }
         }
 
