@@ -46,9 +46,9 @@ namespace Steema.TeeChart.WPF
         public void Draw()
         {
             // Copies the control's WPF size into the chart, rounded by Utils.Round, so that the
-            // chart draws at the control's current size.
-            this.Chart.Width = Steema.TeeChart.Utils.Round(Width);
-            this.Chart.Height = Steema.TeeChart.Utils.Round(Height);
+            // chart draws at the control's current size; a size left unset is taken from the layout.
+            this.Chart.Width = Steema.TeeChart.Utils.Round(double.IsNaN(Width) ? ActualWidth : Width);
+            this.Chart.Height = Steema.TeeChart.Utils.Round(double.IsNaN(Height) ? ActualHeight : Height);
 
             this.Chart.Draw();
         }
