@@ -122,9 +122,9 @@ namespace Steema.TeeChart.WPF
             e.ManipulationContainer = this;
             e.Handled = true;
 
-            // Scales are snapshotted only when _origRect measures exactly 1 by 1. Otherwise the
-            // snapshot already in _scales is kept.
-            if (_origRect.Width == 1d && _origRect.Height == 1d)
+            // Scales are snapshotted only when _origRect is empty or measures exactly 1 by 1.
+            // Otherwise the snapshot already in _scales is kept.
+            if (_origRect.IsEmpty || (_origRect.Width == 1d && _origRect.Height == 1d))
             {
                 _scales = Chart.SaveScales();
             }
