@@ -91,7 +91,7 @@ namespace Steema.TeeChart.WPF
 		Steema.TeeChart.Drawing.Cursor IChart.GetCursor()
 		{
 			// Wraps the control's current WPF cursor by its string form.
-			return new Steema.TeeChart.Drawing.Cursor(this.Cursor.ToString());
+			return new Steema.TeeChart.Drawing.Cursor((this.Cursor ?? System.Windows.Input.Cursors.Arrow).ToString());
 		}
 
 		object IChart.FindParentForm()
