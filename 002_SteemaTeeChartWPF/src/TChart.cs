@@ -193,9 +193,9 @@ namespace Steema.TeeChart.WPF
         ///</summary>
         public BitmapSource Bitmap()
         {
-            // Reads the control's Width and Height properties, not ActualWidth/ActualHeight, so
-            // the result depends on what those properties currently hold.
-            return Bitmap(Width, Height);
+            // Reads the control's Width and Height properties, falling back to ActualWidth and
+            // ActualHeight when a property is not set explicitly.
+            return Bitmap(double.IsNaN(Width) ? ActualWidth : Width, double.IsNaN(Height) ? ActualHeight : Height);
         }
 
         ///<summary>
