@@ -126,17 +126,17 @@ namespace Steema.TeeChart.WPF
                 return "#";
             }
 
-            // "X" formatting does not pad, so a component below 16 yields a single digit: for
-            // A=255, R=16, G=32, B=10 the wpf result is "FF1020A", seven characters, and the
-            // length varies with the values.
-            string alpha = color.A.ToString("X");
-            string red = color.R.ToString("X");
-            string green = color.G.ToString("X");
-            string blue = color.B.ToString("X");
+            // "X2" formatting pads each component to two digits: for A=255, R=16, G=32, B=10
+            // the wpf result is "FF10200A", eight characters, and the length does not vary
+            // with the values.
+            string alpha = color.A.ToString("X2");
+            string red = color.R.ToString("X2");
+            string green = color.G.ToString("X2");
+            string blue = color.B.ToString("X2");
 
             string[] array;
             // wpf puts alpha first, none puts alpha last, and any other value, including win,
-            // drops alpha; the colour above gives "1020AFF" with none and "1020A" with win.
+            // drops alpha; the colour above gives "10200AFF" with none and "10200A" with win.
             if (format == Utils.HexFormat.wpf)
             {
                 array = new string[] { alpha, red, green, blue };
