@@ -41,6 +41,14 @@ namespace TeeChart.Xaml.WPF.Series
             return CanConvertFrom(context, destinationType);
         }
 
+        public override object ConvertTo(ITypeDescriptorContext context, CultureInfo culture, object value, Type destinationType)
+        {
+            if (value != null && destinationType != null && destinationType != typeof(string) && CanConvertTo(context, destinationType))
+                return Convert.ChangeType(value, destinationType, culture);
+
+            return base.ConvertTo(context, culture, value, destinationType);
+        }
+
         public override object ConvertFrom(ITypeDescriptorContext context, CultureInfo culture, object value)
         {
             if (value != null)
