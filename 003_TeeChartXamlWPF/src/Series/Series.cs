@@ -106,7 +106,7 @@ namespace TeeChart.Xaml.WPF.Series
             else
                 this.ItemsSourceType = ItemsSourceType.Unknown;
 
-            // The old collection's points are cleared and its handler detached before the new one
+            // The old collection's points are cleared and its handlers detached before the new one
             // is read, so switching collections never mixes points or leaves the chart reacting to
             // the old collection.
             if (e.OldValue != null)
@@ -116,6 +116,8 @@ namespace TeeChart.Xaml.WPF.Series
                 var oldValue = e.OldValue as System.Collections.Specialized.INotifyCollectionChanged;
                 if (oldValue != null)
                     oldValue.CollectionChanged -= ItemsSourceCollectionChanged;
+
+                Refresh();
             }
 
             if (e.NewValue != null)
@@ -384,8 +386,10 @@ namespace TeeChart.Xaml.WPF.Series
                 case NotifyCollectionChangedAction.Add:
                     {
                         // ObservableCollection raises one Add event per inserted element, so
-                        // NewItems holds a single item here.
+                        // NewItems holds a single item here. An insertion before the end rebuilds.
                         var newItem = e.NewItems[0];
+                        if (e.NewStartingIndex + e.NewItems.Count != this.items.Count)
+                            goto default;
                         AddData(newItem);
                     }
                     break;
@@ -411,8 +415,10 @@ namespace TeeChart.Xaml.WPF.Series
             {
                 case System.Collections.Specialized.NotifyCollectionChangedAction.Add:
                     {
-                        // Each added element goes through AddData. Every other action clears the
-                        // chart and re-adds all of ItemsSource.
+                        // Each element added at the end goes through AddData. An insertion before
+                        // the end and every other action clear the chart and re-add all of ItemsSource.
+                        if (e.NewStartingIndex + e.NewItems.Count != ItemsSource.Cast<object>().Count())
+                            goto default;
                         foreach (var item in e.NewItems)
                             AddData(item);
                     }
@@ -434,8 +440,8 @@ namespace TeeChart.Xaml.WPF.Series
         void Refresh()
         {
             IEnumerable data;
-            // With samples or no source there is nothing to observe, and the existing
-            // subscriptions are left untouched.
+            // With samples or no source there is nothing to observe, so only the existing
+            // subscriptions are released.
             switch (this.ItemsSourceType)
             {
                 case ItemsSourceType.ItemsSource:
@@ -447,7 +453,8 @@ namespace TeeChart.Xaml.WPF.Series
                     break;
 
                 default:
-                    return;
+                    data = null;
+                    break;
             }
 
             // Detaching every earlier handler first means an element that stays in the collection
@@ -464,6 +471,9 @@ namespace TeeChart.Xaml.WPF.Series
 
             // Only elements implementing INotifyPropertyChanged are observed; numbers and strings
             // are skipped.
+            if (data == null)
+                return;
+
             foreach (var item in data.OfType<INotifyPropertyChanged>())
             {
                 item.PropertyChanged += OnItemPropertyChanged;
@@ -492,6 +502,9 @@ namespace TeeChart.Xaml.WPF.Series
                 default:
                     return;
             }
+
+            if (items == null)
+                return;
 
             this.Chart.Clear();
 
