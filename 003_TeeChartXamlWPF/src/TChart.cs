@@ -468,6 +468,8 @@ namespace TeeChart.Xaml.WPF
         private void Clear()
         {
             _Chart.Series.Clear();
+            for (int i = 1; i < logicalChildren.Count; i++)
+                RemoveLogicalChild(logicalChildren[i]);
             logicalChildren.RemoveRange(1, logicalChildren.Count - 1);
         }
 
