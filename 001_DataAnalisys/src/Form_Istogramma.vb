@@ -1,9 +1,9 @@
 ''' <summary>
 ''' Builds a histogram of one logger channel, taking its samples from the main Form_graphs default
-''' instance. On load, PopolaComboBoxCanale fills the channel list from dataset A with channels that
-''' are active and visible, and the plot handler then reads dataset A or B according to
-''' DatasetAttivo. The selected ChannelItem carries the channel's index into EstraiArrayDati. Any
-''' change of channel, range or bin count re-runs the plot handler through ButtonPlot.PerformClick.
+''' instance. On load, PopolaComboBoxCanale fills the channel list with channels that are active and
+''' visible, and both it and the plot handler read dataset A or B according to DatasetAttivo. The
+''' selected ChannelItem carries the channel's index into EstraiArrayDati. Any change of channel,
+''' range or bin count re-runs the plot handler through ButtonPlot.PerformClick.
 ''' </summary>
 Public Class Form_Istogramma
     ' Classe interna per gestire i dati dei canali nella ComboBox
@@ -44,6 +44,7 @@ Public Class Form_Istogramma
         cmbChannel.Items.Clear()
         Dim mainForm As Form_graphs = Form_graphs
         Dim data As Form_graphs.LoggerData = mainForm.Logger_Data_a
+        If mainForm.DatasetAttivo = "B" Then data = mainForm.Logger_Data_b
 
         ' With no data the list stays empty, and the plot handler stops at its first check.
         If data Is Nothing OrElse data.Samples.Count = 0 Then
@@ -51,8 +52,8 @@ Public Class Form_Istogramma
         End If
 
         For i As Integer = 0 To 37
-            ' A channel is offered only if it is active in dataset A and visible in the main
-            ' chart.
+            ' A channel is offered only if it is active in the active dataset and visible in the
+            ' main chart.
             If data.AttivazioneCanali(i) AndAlso mainForm.listaCanali(i).Visible Then
                 Dim item As New ChannelItem With {
                     .Index = i,

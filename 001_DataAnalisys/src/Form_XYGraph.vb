@@ -21,14 +21,16 @@ Public Class Form_XYGraph
     End Sub
 
     ''' <summary>
-    ''' Builds the channel lists from dataset A's activation flags and the main form's visible
-    ''' channels, checking positions 0 to 37; nothing is added when there is no data or no samples.
+    ''' Builds the channel lists from the active dataset's activation flags and the main form's
+    ''' visible channels, checking positions 0 to 37; nothing is added when there is no data or no
+    ''' samples.
     ''' </summary>
     Private Sub PopolaComboBoxCanali()
         cmbChannelX.Items.Clear()
         cmbChannelY.Items.Clear()
         Dim frmGraphs As Form_graphs = My.Forms.Form_graphs
         Dim loggerData As Form_graphs.LoggerData = frmGraphs.Logger_Data_a
+        If frmGraphs.DatasetAttivo = "B" Then loggerData = frmGraphs.Logger_Data_b
         If loggerData Is Nothing OrElse loggerData.Samples.Count = 0 Then Return
         For i As Integer = 0 To 37
             If loggerData.AttivazioneCanali(i) AndAlso frmGraphs.listaCanali(i).Visible Then
