@@ -437,6 +437,7 @@ uscita_1:
                         End If
                         ToolStripProgressBar1.Value = 0
                         ToolStripLabel1.Text = "Receiving configuration"
+                        Me.Enabled = False
                         For i = 0 To 3
                             ' Same progress steps as the send routine: 25, 50, 75 and 100.
                             ToolStripProgressBar1.Value = 100 - (4 - (i + 1)) * 25
@@ -465,6 +466,7 @@ uscita_1:
         End If
 uscita_1:
         serialPort1.Close()  'chiude la porta seriale
+        Me.Enabled = True
         If errore = 0 Then
             MessageBox.Show("Configuration received succesfully", "Firmware", MessageBoxButtons.OK)
         Else

@@ -590,6 +590,7 @@ Partial Public Class Form_logger
                         serialPort1.Open()
                     End If
 
+                    Me.Enabled = False
                     For i = 0 To 3
 
                         ' Lets the window process pending messages between pages so it keeps
@@ -630,6 +631,7 @@ Partial Public Class Form_logger
         End If
 
         serialPort1.Close()
+        Me.Enabled = True
 
         If errore = 0 Then
             MessageBox.Show("Configuration sent succesfully", "Firmware")
@@ -675,6 +677,7 @@ Partial Public Class Form_logger
                         serialPort1.Open()
                     End If
 
+                    Me.Enabled = False
                     For contatore_pagine = 0 To 3
 
                         My.Application.DoEvents()
@@ -702,6 +705,7 @@ Partial Public Class Form_logger
         End If
 
         serialPort1.Close()
+        Me.Enabled = True
 
         If errore = 0 Then
             MessageBox.Show("Configuration received succesfully", "Firmware")
