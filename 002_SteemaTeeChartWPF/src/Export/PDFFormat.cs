@@ -91,7 +91,6 @@ namespace Steema.TeeChart.WPF.Export
         {
             double left, right, top, bottom;
             double w, h;
-            XUnit lxw, lxh;
             Rect result = new Rect(new Point(0, 0), new Size(width, height));
 
             w = result.Width;
@@ -117,11 +116,9 @@ namespace Steema.TeeChart.WPF.Export
                 // rectangle runs from (100,100) to (2380,3408).
                 case PDFPosition.Margins:
                     left = margins.Left;
-                    lxw = document.Width;
-                    right = Utils.Round(lxw.Value) - margins.Right;
+                    right = Utils.Round(document.Width.Value) - margins.Right;
                     top = margins.Top;
-                    lxh = document.Height;
-                    bottom = Utils.Round(lxh.Value) - margins.Bottom;
+                    bottom = Utils.Round(document.Height.Value) - margins.Bottom;
                     break;
 
                 // This case shrinks the chart's own rectangle instead of the page. For an 800x600
