@@ -61,9 +61,9 @@ namespace Steema.TeeChart.WPF
             }
         }
 
-        private Steema.TeeChart.Drawing.MouseEventArgs GetMouseEventArgs(System.Windows.Input.StylusEventArgs grb, System.Windows.IInputElement grc)
+        private Steema.TeeChart.Drawing.MouseEventArgs GetMouseEventArgs(System.Windows.Input.StylusEventArgs args, System.Windows.IInputElement relativeTo)
         {
-            var pos = grb.GetPosition(grc);
+            var pos = args.GetPosition(relativeTo);
             // A stylus carries no buttons, so the press is sent with None, zero clicks and zero
             // delta, at rounded coordinates.
             return new Steema.TeeChart.Drawing.MouseEventArgs(Steema.TeeChart.Drawing.MouseButtons.None, 0, Utils.Round(pos.X), Utils.Round(pos.Y), 0);
@@ -213,36 +213,36 @@ namespace Steema.TeeChart.WPF
             base.OnMouseLeave(e);
         }
 
-        private Steema.TeeChart.Drawing.MouseEventArgs GetMouseEventArgs(MouseWheelEventArgs grb, System.Windows.IInputElement grc)
+        private Steema.TeeChart.Drawing.MouseEventArgs GetMouseEventArgs(MouseWheelEventArgs args, System.Windows.IInputElement relativeTo)
         {
             // Only one button is reported, chosen in the order Left, Right, Middle, XButton1,
             // XButton2. With left and right both held, Left is sent.
             Steema.TeeChart.Drawing.MouseButtons buttons = Steema.TeeChart.Drawing.MouseButtons.None;
 
-            if (grb.LeftButton == MouseButtonState.Pressed)
+            if (args.LeftButton == MouseButtonState.Pressed)
             {
                 buttons = Steema.TeeChart.Drawing.MouseButtons.Left;
             }
-            else if (grb.RightButton == MouseButtonState.Pressed)
+            else if (args.RightButton == MouseButtonState.Pressed)
             {
                 buttons = Steema.TeeChart.Drawing.MouseButtons.Right;
             }
-            else if (grb.MiddleButton == MouseButtonState.Pressed)
+            else if (args.MiddleButton == MouseButtonState.Pressed)
             {
                 buttons = Steema.TeeChart.Drawing.MouseButtons.Middle;
             }
-            else if (grb.XButton1 == MouseButtonState.Pressed)
+            else if (args.XButton1 == MouseButtonState.Pressed)
             {
                 buttons = Steema.TeeChart.Drawing.MouseButtons.XButton1;
             }
-            else if (grb.XButton2 == MouseButtonState.Pressed)
+            else if (args.XButton2 == MouseButtonState.Pressed)
             {
                 buttons = Steema.TeeChart.Drawing.MouseButtons.XButton2;
             }
 
-            System.Windows.Point pos = grb.GetPosition(grc);
+            System.Windows.Point pos = args.GetPosition(relativeTo);
             // The wheel event is sent as one click, with the wheel delta passed through unchanged.
-            return new Steema.TeeChart.Drawing.MouseEventArgs(buttons, 1, Utils.Round(pos.X), Utils.Round(pos.Y), grb.Delta);
+            return new Steema.TeeChart.Drawing.MouseEventArgs(buttons, 1, Utils.Round(pos.X), Utils.Round(pos.Y), args.Delta);
         }
 
         protected override void OnMouseWheel(MouseWheelEventArgs e)
@@ -263,50 +263,50 @@ namespace Steema.TeeChart.WPF
 
         #region IChart implementation
 
-        Steema.TeeChart.Drawing.IImage IChart.FillBitmap(System.Drawing.Rectangle grb, int grc, int grd, int gre, int grf, Func<int, System.Drawing.Color> grg, Func<int, int, int> grh)
+        Steema.TeeChart.Drawing.IImage IChart.FillBitmap(System.Drawing.Rectangle bounds, int width, int height, int xStartIndex, int zStartIndex, Func<int, System.Drawing.Color> valueColor, Func<int, int, int> index)
         {
             // Applies nearest-neighbour scaling to the whole control, so that scaled bitmap pixels
             // stay as hard-edged blocks instead of blurring.
             System.Windows.Media.RenderOptions.SetBitmapScalingMode(this, System.Windows.Media.BitmapScalingMode.NearestNeighbor);
-            var bmp = UtilsWPF.FillBitmap(grb, grc, grd, gre, grf, grg, grh);
+            var bmp = UtilsWPF.FillBitmap(bounds, width, height, xStartIndex, zStartIndex, valueColor, index);
 
             return new Steema.TeeChart.WPF.Drawing.TImage(bmp);
         }
 
-        bool IChart.IsValidSource(object grb)
+        bool IChart.IsValidSource(object source)
         {
             // All three data callbacks delegate to DataSeriesSource.
-            return DataSeriesSource.IsValidSource(grb);
+            return DataSeriesSource.IsValidSource(source);
         }
 
-        bool IChart.TryRefreshData(Steema.TeeChart.Styles.Series grb)
+        bool IChart.TryRefreshData(Steema.TeeChart.Styles.Series series)
         {
-            return DataSeriesSource.kbf(grb);
+            return DataSeriesSource.TryRefreshData(series);
         }
 
-        void IChart.FillSeries(Steema.TeeChart.Styles.Series grb, System.Data.IDataReader grc)
+        void IChart.FillSeries(Steema.TeeChart.Styles.Series series, System.Data.IDataReader reader)
         {
-            DataSeriesSource.kba(grb, grc);
+            DataSeriesSource.FillSeries(series, reader);
         }
 
-        bool IChart.AddToContainer(System.ComponentModel.IComponent grb, bool grc)
+        bool IChart.AddToContainer(System.ComponentModel.IComponent component, bool value)
         {
             // The container methods here always return false, and GetContainer always returns
             // null.
             return false;
         }
 
-        bool IChart.AddToContainer(System.ComponentModel.IComponent grb)
+        bool IChart.AddToContainer(System.ComponentModel.IComponent component)
         {
             return false;
         }
 
-        bool IChart.RemoveFromContainer(System.ComponentModel.IComponent grb, bool grc)
+        bool IChart.RemoveFromContainer(System.ComponentModel.IComponent component, bool value)
         {
             return false;
         }
 
-        bool IChart.RemoveFromContainer(System.ComponentModel.IComponent grb)
+        bool IChart.RemoveFromContainer(System.ComponentModel.IComponent component)
         {
             return false;
         }
@@ -327,26 +327,26 @@ namespace Steema.TeeChart.WPF
             grb.CheckLicense(this, new TeeFileLicenseProvider());
         }
 
-        void IChart.DrawBackColor(Steema.TeeChart.Drawing.IGraphics3D grb)
+        void IChart.DrawBackColor(Steema.TeeChart.Drawing.IGraphics3D g)
         {
         }
 
-        void IChart.DoAdornerUpdate(ref bool grb, AdornerType grc)
+        void IChart.DoAdornerUpdate(ref bool added, AdornerType type)
         {
-            // grb is a by-ref flag owned by the caller. The first call attaches zoomAdorner to the adorner
+            // added is a by-ref flag owned by the caller. The first call attaches zoomAdorner to the adorner
             // layer for ZoomMagnify, then sets the flag so later calls skip the attach. For other
             // adorner types, the flag is set without attaching anything.
-            if (!grb)
+            if (!added)
             {
-                if (grc == AdornerType.ZoomMagnify)
+                if (type == AdornerType.ZoomMagnify)
                 {
                     ModifyAdornerLayer(true, this.zoomAdorner);
                 }
-                grb = true;
+                added = true;
             }
 
             // Every ZoomMagnify call refreshes zoomAdorner, including the one that just attached it.
-            if (grc == AdornerType.ZoomMagnify)
+            if (type == AdornerType.ZoomMagnify)
             {
                 this.zoomAdorner.DoUpdate();
             }
@@ -378,11 +378,11 @@ namespace Steema.TeeChart.WPF
             base.OnKeyUp(e);
         }
 
-        private Steema.TeeChart.Drawing.KeyEventArgs GetKeyEventArgs(System.Windows.Input.KeyEventArgs grb)
+        private Steema.TeeChart.Drawing.KeyEventArgs GetKeyEventArgs(System.Windows.Input.KeyEventArgs args)
         {
             // The WPF Key is cast to Keys by its number, and that number is looked up among the
             // defined Keys values. A number that no Keys value has yields default(Keys).
-            return new Steema.TeeChart.Drawing.KeyEventArgs(System.Enum.GetValues(typeof(Steema.TeeChart.Drawing.Keys)).Cast<Steema.TeeChart.Drawing.Keys>().Where<Steema.TeeChart.Drawing.Keys>(c => c == ((Steema.TeeChart.Drawing.Keys)grb.Key)).FirstOrDefault<Steema.TeeChart.Drawing.Keys>());
+            return new Steema.TeeChart.Drawing.KeyEventArgs(System.Enum.GetValues(typeof(Steema.TeeChart.Drawing.Keys)).Cast<Steema.TeeChart.Drawing.Keys>().Where<Steema.TeeChart.Drawing.Keys>(c => c == ((Steema.TeeChart.Drawing.Keys)args.Key)).FirstOrDefault<Steema.TeeChart.Drawing.Keys>());
         }
 
         protected override void OnKeyDown(System.Windows.Input.KeyEventArgs e)

@@ -1,9 +1,9 @@
 /*
- * Loads a chart series from ADO.NET sources and related inputs. kbf looks at the series'
- * DataSource, picks a loader by runtime type, and wraps each load in BeginUpdate/Clear/EndUpdate.
- * Adapters are first filled into a new DataSet, and only its first table is used. kba reads a
- * single numeric column from an open reader. kbb finds the table behind the source and selects it
- * in a combo box.
+ * Loads a chart series from ADO.NET sources and related inputs. TryRefreshData looks at the
+ * series' DataSource, picks a loader by runtime type, and wraps each load in
+ * BeginUpdate/Clear/EndUpdate. Adapters are first filled into a new DataSet, and only its first
+ * table is used. FillSeries reads a single numeric column from an open reader. SelectSourceTable
+ * finds the table behind the source and selects it in a combo box.
  */
 using Steema.TeeChart.Styles;
 using System;
@@ -45,7 +45,7 @@ namespace Steema.TeeChart.WPF.Data
         /// Appends one point per remaining reader row, taken from the DataMember column. A closed
         /// reader adds nothing, and the series is not cleared first.
         /// </summary>
-        internal static void kba(Steema.TeeChart.Styles.Series series, System.Data.IDataReader reader)
+        internal static void FillSeries(Steema.TeeChart.Styles.Series series, System.Data.IDataReader reader)
         {
             if (!reader.IsClosed)
             {
@@ -85,7 +85,7 @@ namespace Steema.TeeChart.WPF.Data
         /// Collects the candidate tables behind the series' source, then selects the first one that
         /// also appears in the combo box. If none matches, the current selection is left as it is.
         /// </summary>
-        internal static void kbb(Steema.TeeChart.Styles.Series series, ComboBox comboBox)
+        internal static void SelectSourceTable(Steema.TeeChart.Styles.Series series, ComboBox comboBox)
         {
             ArrayList arrayList = new ArrayList();
             DataTable table = null;
@@ -172,7 +172,7 @@ namespace Steema.TeeChart.WPF.Data
         /// Reloads the series from its DataSource and returns true when the source type is
         /// recognised, even if nothing was loaded; it returns false otherwise.
         /// </summary>
-        internal static bool kbf(Steema.TeeChart.Styles.Series series)
+        internal static bool TryRefreshData(Steema.TeeChart.Styles.Series series)
         {
             object source = series.DataSource;
 

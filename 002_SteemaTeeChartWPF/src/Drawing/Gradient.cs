@@ -89,32 +89,32 @@ public class Gradient : TeeWPFBase, IGradient
     public System.Drawing.Rectangle CustomTargetRectangle { get; set; }
 
     /// <summary>
-    /// Writes the settings of this gradient into grb. Most go straight to fields, so no Invalidate
+    /// Writes the settings of this gradient into target. Most go straight to fields, so no Invalidate
     /// runs on the target, but the radial centre, origin and radii go through their properties,
     /// whose setters are plain assignments. Clone is the only caller shown.
     /// </summary>
-    private void CopyTo(Gradient grb)
+    private void CopyTo(Gradient target)
     {
-        grb._direction = this._direction;
-        grb._mappingMode = this._mappingMode;
-        grb._endPoint = this._endPoint;
-        grb._transparency = this._transparency;
-        grb._startPoint = this._startPoint;
-        grb.RadialCenter = this._radialCenter;
-        grb._angle = this._angle;
-        grb._endColor = this._endColor;
-        grb._interpolationMode = this._interpolationMode;
-        grb._useMiddle = this._useMiddle;
-        grb._useStandardGradient = this._useStandardGradient;
-        grb._wrapMode = this._wrapMode;
-        grb._visible = this._visible;
-        grb._startColor = this._startColor;
-        grb.RadialOrigin = this._radialOrigin;
-        grb._defaultVisible = this._defaultVisible;
-        grb._middleColor = this._middleColor;
-        grb.RadiusY = this._radiusY;
-        grb.RadiusX = this._radiusX;
-        grb._gradientStops = this._gradientStops?.Clone();
+        target._direction = this._direction;
+        target._mappingMode = this._mappingMode;
+        target._endPoint = this._endPoint;
+        target._transparency = this._transparency;
+        target._startPoint = this._startPoint;
+        target.RadialCenter = this._radialCenter;
+        target._angle = this._angle;
+        target._endColor = this._endColor;
+        target._interpolationMode = this._interpolationMode;
+        target._useMiddle = this._useMiddle;
+        target._useStandardGradient = this._useStandardGradient;
+        target._wrapMode = this._wrapMode;
+        target._visible = this._visible;
+        target._startColor = this._startColor;
+        target.RadialOrigin = this._radialOrigin;
+        target._defaultVisible = this._defaultVisible;
+        target._middleColor = this._middleColor;
+        target.RadiusY = this._radiusY;
+        target.RadiusX = this._radiusX;
+        target._gradientStops = this._gradientStops?.Clone();
     }
 
     /// <summary>

@@ -57,9 +57,9 @@ namespace Steema.TeeChart.WPF.Drawing
 		/// the current culture, unlike FloatToStr. For example, Rect(10,20,30,40) gives
 		/// "10,20,30,40".
 		/// </summary>
-		private String Rect2String(Rect grb)
+		private String Rect2String(Rect rect)
 		{
-			return grb.Left.ToString()+","+grb.Top.ToString()+","+grb.Width.ToString()+","+grb.Height.ToString();
+			return rect.Left.ToString()+","+rect.Top.ToString()+","+rect.Width.ToString()+","+rect.Height.ToString();
 		}
 		
 		protected override void DoText(double x, double y, String  text, double 
@@ -430,39 +430,39 @@ namespace Steema.TeeChart.WPF.Drawing
 		public override void Draw(Rect destRect, Rect srcRect, System.Windows.Media.Imaging.BitmapSource image, bool transparent)
 		{
 		}
-		private void DoColor(ChartBrush grb)
+		private void DoColor(ChartBrush brush)
 		{
 			// When the brush is hidden, nothing is written and the script keeps its previous
 			// fillStyle.
-			if(grb.Visible)
-				AddToStream("ctx.fillStyle=\""+GetHexa(grb.Color)+"\";");
+			if(brush.Visible)
+				AddToStream("ctx.fillStyle=\""+GetHexa(brush.Color)+"\";");
 		}
-		private void DoGradient(Gradient grb, Rect grc)
+		private void DoGradient(Gradient gradient, Rect rect)
 		{
 			GradientDirection dir; 
-			dir=grb.Direction;
+			dir=gradient.Direction;
 			// Picks the gradient line from the direction. For LeftRight with Rect(10,20,100,50),
 			// the line runs from (10,20) to (110,70). BottomTop fixes x at 0, and RightLeft fixes
 			// y at 0.
 			switch(dir)
 			{
 				case GradientDirection.TopBottom:
-					SetGradient(grc.Right, grc.Top, grc.Left, 
-						grc.Bottom, grb.StartColor,grb.EndColor);
+					SetGradient(rect.Right, rect.Top, rect.Left, 
+						rect.Bottom, gradient.StartColor,gradient.EndColor);
 					break;
 				case GradientDirection.BottomTop:
-					SetGradient(0,grc.Bottom,0,grc.Top,grb.StartColor,grb.EndColor);
+					SetGradient(0,rect.Bottom,0,rect.Top,gradient.StartColor,gradient.EndColor);
 					break;
 				case GradientDirection.LeftRight:
-					SetGradient(grc.Left,grc.Top,grc.Right,
-						grc.Bottom,grb.StartColor,grb.EndColor);
+					SetGradient(rect.Left,rect.Top,rect.Right,
+						rect.Bottom,gradient.StartColor,gradient.EndColor);
 					break;
 				case GradientDirection.RightLeft:
-					SetGradient(grc.Right,0, grc.Left,0, grb.StartColor,grb.EndColor);
+					SetGradient(rect.Right,0, rect.Left,0, gradient.StartColor,gradient.EndColor);
 					break;
 				default:
-					SetGradient(grc.Right, grc.Top, grc.Left, 
-						grc.Bottom, grb.StartColor,grb.EndColor);
+					SetGradient(rect.Right, rect.Top, rect.Left, 
+						rect.Bottom, gradient.StartColor,gradient.EndColor);
 					break;
 			}
 			// Assigns gradient_N, named from the counter value SetGradient just raised, as the

@@ -603,12 +603,12 @@ namespace Steema.TeeChart.WPF.Drawing
         }
 
         /// <summary>
-        /// The colour comes from grd when it is given, otherwise from the current Brush. The stroke
+        /// The colour comes from brushGiven when it is given, otherwise from the current Brush. The stroke
         /// always comes from the current Pen.
         /// </summary>
-        private string GetPaintStyleSVG(bool isFill, bool withPen, ChartBrush grd = null)
+        private string GetPaintStyleSVG(bool isFill, bool withPen, ChartBrush brushGiven = null)
         {
-            var brush = grd ?? Brush;
+            var brush = brushGiven ?? Brush;
 
             string paletteStyle = null;
             // Text path (both flags false): returns only the fill colour. If the brush is hidden
