@@ -1,7 +1,7 @@
 /*
- * Stand-in for the smaller chart engine core namespaces that 002 and 003 call: tools
- * (Steema.TeeChart.Tools), animations (.Animations), import (.Import), export (.Export) and data
- * sources (.Data). Each keeps what it is given; the exporters write nothing of their own.
+ * Stand-in for the smaller chart engine core namespaces that SteemaTeeChartWPF and TeeChartXamlWPF
+ * call: tools (Steema.TeeChart.Tools), animations (.Animations), import (.Import), export (.Export)
+ * and data sources (.Data). Each keeps what it is given; the exporters write nothing of their own.
  */
 using System.Collections;
 using System.Collections.Generic;
