@@ -195,9 +195,9 @@ Partial Public Class Form_logger
     ''' </summary>
     Sub Esporta_dati_Universal(contenuto_file As String, path_file As String, formato As String)
         ' Creo la testa del file formatta MoTeC
-        Dim vehicle As String = TextBox3.Text
-        Dim venue As String = TextBox4.Text
-        Dim user As String = TextBox2.Text
+        Dim nome_evento As String = TextBox3.Text
+        Dim nome_sessione As String = TextBox4.Text
+        Dim nome_logger As String = TextBox2.Text
         ' The date and time in the header are when the export runs, not when the data was logged.
         Dim currentDate As String = DateTime.Now.ToString("dd/MM/yyyy") ' Formato: DD/MM/YYYY
         Dim currentTime As String = DateTime.Now.ToString("HH:mm:ss") ' Formato: HH:mm:ss (24H)
@@ -285,8 +285,8 @@ Partial Public Class Form_logger
             If formato = "MOTEC" Then
                 ' Scrivo la testa di motec in formato CSV
                 writer.WriteLine("Format,MoTeC CSV File")
-                writer.WriteLine("Venue," + vehicle)
-                writer.WriteLine("Vehicle," + user)
+                writer.WriteLine("Venue," + nome_evento)
+                writer.WriteLine("Vehicle," + nome_logger)
                 writer.WriteLine("Date," + currentDate)
                 writer.WriteLine("Time," + currentTime)
                 writer.WriteLine("Comment,Export from GRIPONE datalogger")
@@ -403,14 +403,14 @@ Partial Public Class Form_logger
         ' Creo la testa del file formatta MoTeC
         Dim currentDate As String = DateTime.Now.ToString("dd/MM/yyyy") ' Formato: DD/MM/YYYY
         Dim currentTime As String = DateTime.Now.ToString("HH:mm:ss") ' Formato: HH:mm:ss (24H)
-        Dim vehicle As String = TextBox3.Text
-        Dim venue As String = TextBox4.Text
-        Dim user As String = TextBox2.Text
+        Dim nome_evento As String = TextBox3.Text
+        Dim nome_sessione As String = TextBox4.Text
+        Dim nome_logger As String = TextBox2.Text
         ' All header and data text collects here and reaches disk only through File.WriteAllText.
         Dim csvText As New StringBuilder()
         csvText.AppendLine("Format,MoTeC CSV File")
-        csvText.AppendLine("Venue," + vehicle)
-        csvText.AppendLine("Vehicle," + user)
+        csvText.AppendLine("Venue," + nome_evento)
+        csvText.AppendLine("Vehicle," + nome_logger)
         csvText.AppendLine("Date," + DateTime.Now.ToString("dd/MM/yyyy"))
         csvText.AppendLine("Time," + DateTime.Now.ToString("HH:mm:ss"))
         csvText.AppendLine("Comment,Export from GRIPONE datalogger")
@@ -675,7 +675,7 @@ Partial Public Class Form_logger
     End Sub
 
     Private Sub TabPage2_GotFocus(sender As Object, e As EventArgs) Handles TabPage2.GotFocus
-        ' Copies TextBox1 into TextBox2, the field the exports use as the user in their header.
+        ' Copies TextBox1 into TextBox2, the logger name that the exports write as Vehicle.
         TextBox2.Text = TextBox1.Text
     End Sub
 
