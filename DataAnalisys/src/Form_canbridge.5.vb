@@ -617,7 +617,6 @@ uscita_1:
                             numero = numero * 256
                             numero = numero + CDbl(risultato)
                             If numero > 0 Then
-                                dataset_numero(i) = numero 'numero del dataset memorizzato nella posizione del traccaiato
                                 j = j + 1
                             End If
                             dataset_numero(i) = numero

@@ -228,7 +228,6 @@ chiudi_porta:
 						numeroDataset += stringa
 
 						If numeroDataset > 0 Then
-							dataset_numero(i) = numeroDataset
 							pos += 1
 						End If
 
