@@ -640,13 +640,13 @@ chiudi_porta:
 					'---- export csv su file Mtec se richiesto
 					If CheckBox5.Checked = True Then
 						' Salvataggio del file con StringBuilder
-						Esporta_dati_csv_motec(csvBuilderMotec.ToString(), Path.Combine(Path.GetDirectoryName(saveFileDialog.FileName), Path.GetFileNameWithoutExtension(saveFileDialog.FileName) & "_Motec.csv"))
+						Esporta_dati_csv_motec(csvBuilderMotec.ToString(), Path.ChangeExtension(saveFileDialog.FileName, Nothing) & "_Motec.csv")
 					End If
 
 					'---- export csv su file AEM se richiesto
 					If CheckBox4.Checked = True Then
 						' Salvataggio del file con StringBuilder
-						Esporta_dati_AEM(csvBuilderMotec.ToString(), Path.Combine(Path.GetDirectoryName(saveFileDialog.FileName), Path.GetFileNameWithoutExtension(saveFileDialog.FileName) & "_AEM.csv"))
+						Esporta_dati_AEM(csvBuilderMotec.ToString(), Path.ChangeExtension(saveFileDialog.FileName, Nothing) & "_AEM.csv")
 					End If
 
 				Catch ex As Exception
