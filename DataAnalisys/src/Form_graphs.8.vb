@@ -495,16 +495,10 @@ Partial Public Class Form_graphs
                     ' Calcola la colonna Lap e Tempo derivato dalla geolocalizzazione, se due dataset GPS sono disponibili
                     CalcolaLapDaGPS("A")
 
-                Catch ex As Exception
-                    MessageBox.Show("Error loading file: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End Try
-
-            End If
             ' Qui è il caso di aggiornare il ciclo asincrono
             lblStato.Text = "Calculating virtual channels..."
-            ' From here on the code sits outside the dialog check and the Try. The calculation and
-            ' refreshes therefore also run after a cancel or a failed import, using whatever
-            ' Global_Data_A holds at that moment.
+            ' The calculation and refreshes run only after a successful import, inside the Try,
+            ' as for dataset B.
             AdattaDimensioneProgressBar() ' <-- AGGIORNAMENTO DINAMICO PROGRESS BAR
             Await CalcolaCanaliVirtualiAsync(Global_Data_A, Global_total_samples_A, Global_frequency_A, "A") ' <-- CHIAMATA ASINCRONA (DATASET A)
             Aggiorna_FormsPlot1(Logger_Data_a)   ' aggiorna il grafico in sub interna
@@ -520,12 +514,16 @@ Partial Public Class Form_graphs
                 DataGridView1.Rows(0).Selected = True
                 GestisciVisibilitaAssi_ScottPlot() ' Usa la nuova sub
             End If
+            lblStato.Text = "Dataset loaded! "
 
+                Catch ex As Exception
+                    MessageBox.Show("Error loading file: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
+
+            End If
         End Using
 
-        ' This message is shown on every exit from the dialog, including a cancel. The progress
-        ' bar is reset and resized after it.
-        lblStato.Text = "Dataset loaded! "
+        ' The progress bar is reset and resized on every exit from the dialog, including a cancel.
         pbProgresso.Value = 0
         AdattaDimensioneProgressBar()
 

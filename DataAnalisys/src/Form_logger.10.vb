@@ -15,7 +15,7 @@ Partial Public Class Form_logger
         ' Sectors 1200 to 1298 inclusive hold the index, 99 sectors in all.
         Dim settore_partenza As Long = 1200
         Dim settore_fine As Long = 1298
-        Dim dataset_indirizzo_buffer(0 To (settore_fine - settore_partenza) * 125) As Integer
+        Dim dataset_indirizzo_buffer(0 To (settore_fine - settore_partenza + 1) * 125 - 1) As Integer
         ' Running count of valid entries over all index sectors; unlike cont_dataset_trovati it
         ' never wraps, so it supplies the dataset numbers and the final quantity.
         Dim indice_indirizzo_buffer As Integer

@@ -155,6 +155,7 @@ Public Class ScriptGlobals
         Dim hp_tau As Single = 1 / (2 * Math.PI * freqMin)
         Dim hp_alpha = hp_tau / (hp_tau + DeltaT)
         Dim bp_val = hp_alpha * (bp_hp_y(bp_idx) + lp_val - bp_hp_x(bp_idx))
+        If freqMin <= 0 Then bp_val = lp_val ' Nessun passa-alto, come in FiltroHP
         bp_hp_x(bp_idx) = lp_val
         bp_hp_y(bp_idx) = bp_val
         bp_idx += 1

@@ -74,6 +74,11 @@ Public Class GraphsTests
     Public Sub OpenDatasetsAandB_PlotsActiveChannels_InfoActiveDatasetAndUnload()
         Dim g = OpenAandB()
         Ui.Run(Sub()
+                   ' A cancelled open of A keeps what is loaded and reports nothing.
+                   g.lblStato.Text = ""
+                   g.OpenDataset1ToolStripMenuItem.PerformClick()
+                   Ui.Wait(1)
+                   Assert.Equal("", g.lblStato.Text)
                    Dim active = {"GPS1", "GPS2", "GPS3", "GPS4", "ANALOG1", "ANALOG2", "ANALOG3"}
                    Assert.Equal(active.Select(Function(c) "A_" & c), Signals(g.FormsPlot1, "A_").Select(Function(s) s.LegendText))
                    Assert.Equal(active.Select(Function(c) "B_" & c), Signals(g.FormsPlot1, "B_").Select(Function(s) s.LegendText))

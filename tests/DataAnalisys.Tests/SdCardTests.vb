@@ -131,4 +131,17 @@ Public Class SdCardTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Scan_ReadsEveryEntryOfTheLastIndexSector()
+        ' Only the last index sector (1298) holds datasets, as its first and second entries.
+        Dim table = Enumerable.Repeat(0, 98 * 125).Concat({1300, 1301}).ToArray()
+        Dim image = Card("lastsector.img", True, table, New Byte(511) {}, New Byte(511) {})
+        Ui.Run(Sub()
+                   Dim logger = OpenMicroSdTab()
+                   logger.txtPercorsoSD.Text = image
+                   logger.Button9.PerformClick()
+                   Assert.Equal({"Dataset Nr.00002", "Dataset Nr.00001"}, logger.ListBox2.Items.Cast(Of String))
+               End Sub)
+    End Sub
+
 End Class

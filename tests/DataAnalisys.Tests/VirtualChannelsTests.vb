@@ -26,7 +26,8 @@ Public Class VirtualChannelsTests
             dati(15, i) = 10
         Next
         ' The filter's first call has no cut-off, so the second call must keep its own state slot.
-        WriteChannels("@ANALOG1 + @ANALOG2", "deriv(@ANALOG1)", "FiltroLP(@ANALOG2, 0) + FiltroLP(@ANALOG1, 1)", "@VCH1 * 2")
+        ' A band pass with no lower frequency is a low pass alone.
+        WriteChannels("@ANALOG1 + @ANALOG2", "deriv(@ANALOG1)", "FiltroLP(@ANALOG2, 0) + FiltroLP(@ANALOG1, 1)", "@VCH1 * 2", "FiltroBP(@ANALOG2, 0, 1)")
         Dim form As Form_graphs = Nothing
         Dim before As Single(,) = Nothing
         Dim job As Task = Nothing
@@ -54,6 +55,7 @@ Public Class VirtualChannelsTests
             Assert.Equal(10.0F, v(2, 0))
             Assert.Equal(10 + y, v(2, n - 1), 3)
             Assert.Equal(69.0F, v(3, 49))
+            Assert.Equal(10.0F, v(4, 49))
         Finally
             ' The form is shared with other tests: it gets back the virtual data it had.
             If form IsNot Nothing Then form.Global_vData_A = before
