@@ -317,10 +317,10 @@ Partial Class Form_canbridge
         End If
 
         'lunghezza supplento - standard
-        If ComboBox1.Text = "11 bit" Then
+        If ComboBox2.Text = "11 bit" Then
             pagina_com(1, 2) = 11
         End If
-        If ComboBox1.Text = "29 bit (Extended)" Then
+        If ComboBox2.Text = "29 bit (Extended)" Then
             pagina_com(1, 2) = 29
         End If
 

@@ -135,8 +135,15 @@ Fine:
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        ' Sends the list position, which is −1 when nothing is selected, as the dataset number.
-        Ricevi_dataset(ListBox1.SelectedIndex)
+        ' The list leaves out empty slots, so the slot behind the selected entry is found by
+        ' counting the listed slots again; −1 is sent when nothing is selected.
+        Dim voce As Integer = -1
+        Dim slot As Integer = -1
+        Do While voce < ListBox1.SelectedIndex And slot < 999
+            slot += 1
+            If dataset_indirizzo(slot) >= 1300 And dataset_numero(slot) > 0 And slot <= dataset_quantita Then voce += 1
+        Loop
+        Ricevi_dataset(slot)
     End Sub
 
     Private Sub Label26_Click(sender As Object, e As EventArgs) Handles Label26.Click

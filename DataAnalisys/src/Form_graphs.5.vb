@@ -340,10 +340,8 @@ Partial Public Class Form_graphs
     ''' </summary>
     Private Sub CreaConfigurazionePerDataset(pathFileDat As String)
         Try
-            ' Example: "C:\logs\run1.dat" gives the bare name "run1_chsetting.xml". Having no
-            ' folder, it is resolved against the process's current directory by both File.Exists
-            ' and the write below.
-            Dim nomeFileChSetting As String = Path.ChangeExtension(Path.GetFileNameWithoutExtension(pathFileDat) & "_chsetting", ".xml")
+            ' Example: "C:\logs\run1.dat" gives "C:\logs\run1_chsetting.xml", beside the dataset.
+            Dim nomeFileChSetting As String = Path.ChangeExtension(Path.ChangeExtension(pathFileDat, Nothing) & "_chsetting", ".xml")
             ' Verifica se il file chsetting esiste
             If File.Exists(nomeFileChSetting) Then
                 Exit Sub
