@@ -113,9 +113,10 @@ namespace Steema.TeeChart.WPF
             var sen_y = this.Axes.Bottom._iRange / this.Axes.Bottom.IAxisSize * (double.IsNaN(Sensitivity) ? def_sen : Sensitivity);
 
             // Each delta maps one edge of the current and the saved rectangle to values through
-            // the Left axis and scales their difference.
-            double d_val_x = (this.Axes.Left.CalcPosPoint(Utils.Round(rect.Right)) - this.Axes.Left.CalcPosPoint(Utils.Round(_origRect.Right))) * sen_y;
-            double d_val_x2 = (this.Axes.Left.CalcPosPoint(Utils.Round(rect.Left)) - this.Axes.Left.CalcPosPoint(Utils.Round(_origRect.Left))) * sen_y;
+            // its own axis and scales their difference. The Bottom axis grows to the right, the
+            // Left axis upwards, so the horizontal deltas are taken saved minus current.
+            double d_val_x = (this.Axes.Bottom.CalcPosPoint(Utils.Round(_origRect.Right)) - this.Axes.Bottom.CalcPosPoint(Utils.Round(rect.Right))) * sen_y;
+            double d_val_x2 = (this.Axes.Bottom.CalcPosPoint(Utils.Round(_origRect.Left)) - this.Axes.Bottom.CalcPosPoint(Utils.Round(rect.Left))) * sen_y;
 
             double d_val_y = (this.Axes.Left.CalcPosPoint(Utils.Round(rect.Bottom)) - this.Axes.Left.CalcPosPoint(Utils.Round(_origRect.Bottom))) * sen_x;
             double d_val_y2 = (this.Axes.Left.CalcPosPoint(Utils.Round(rect.Top)) - this.Axes.Left.CalcPosPoint(Utils.Round(_origRect.Top))) * sen_x;
@@ -128,10 +129,10 @@ namespace Steema.TeeChart.WPF
             {
                 switch (Panning.Allow)
                 {
-                    case ScrollModes.Horizontal: 
+                    case ScrollModes.Vertical: 
 						this.Axes.Left.SetMinMax(this.Axes.Left.Minimum - d_val_y, this.Axes.Left.Maximum - d_val_y2); 
 						break;
-                    case ScrollModes.Vertical: 
+                    case ScrollModes.Horizontal: 
 						this.Axes.Bottom.SetMinMax(this.Axes.Bottom.Minimum + d_val_x2, this.Axes.Bottom.Maximum + d_val_x); 
 						break;
                     case ScrollModes.Both:

@@ -442,13 +442,12 @@ namespace Steema.TeeChart.WPF.Drawing
 			GradientDirection dir; 
 			dir=gradient.Direction;
 			// Picks the gradient line from the direction. For LeftRight with Rect(10,20,100,50),
-			// the line runs from (10,20) to (110,70). BottomTop fixes x at 0, and RightLeft fixes
-			// y at 0.
+			// the line runs from (10,20) to (110,70). TopBottom and BottomTop fix x at 0, and
+			// RightLeft fixes y at 0.
 			switch(dir)
 			{
 				case GradientDirection.TopBottom:
-					SetGradient(rect.Right, rect.Top, rect.Left, 
-						rect.Bottom, gradient.StartColor,gradient.EndColor);
+					SetGradient(0,rect.Top,0,rect.Bottom,gradient.StartColor,gradient.EndColor);
 					break;
 				case GradientDirection.BottomTop:
 					SetGradient(0,rect.Bottom,0,rect.Top,gradient.StartColor,gradient.EndColor);

@@ -613,7 +613,7 @@ namespace Steema.TeeChart.WPF.Drawing
         /// </summary>
         public override void Polyline(params Point[] p)
         {
-            doPointsShape(Brush, Pen, true, p);
+            doPointsShape(Brush, Pen, false, p);
         }
 
         public override void Polygon(params PointDouble[] p)
@@ -625,7 +625,7 @@ namespace Steema.TeeChart.WPF.Drawing
 
         public override void Polygon(params Point[] p)
         {
-            doPointsShape(Brush, Pen, false, p);
+            doPointsShape(Brush, Pen, true, p);
         }
 
         public override void Draw(Rect destRect, Rect srcRect, BitmapSource image, bool transparent)
@@ -650,7 +650,7 @@ namespace Steema.TeeChart.WPF.Drawing
         /// </summary>
         public override void LineTo(double x, double y)
         {
-            AddToStream("<v:line from=\"" + PointToStr(fx, fy) + "\" to=\"" + PointToStr(x, y) + GetStrokeStr("line"));
+            AddToStream("<v:line from=\"" + PointToStr(fx, fy) + "\" to=\"" + PointToStr(x, y) + "\"" + GetStrokeStr("line"));
             fx = x;
             fy = y;
         }
