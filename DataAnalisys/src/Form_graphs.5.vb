@@ -341,7 +341,7 @@ Partial Public Class Form_graphs
     Private Sub CreaConfigurazionePerDataset(pathFileDat As String)
         Try
             ' Example: "C:\logs\run1.dat" gives "C:\logs\run1_chsetting.xml", beside the dataset.
-            Dim nomeFileChSetting As String = Path.ChangeExtension(Path.ChangeExtension(pathFileDat, Nothing) & "_chsetting", ".xml")
+            Dim nomeFileChSetting As String = Path.ChangeExtension(pathFileDat, Nothing) & "_chsetting.xml"
             ' Verifica se il file chsetting esiste
             If File.Exists(nomeFileChSetting) Then
                 Exit Sub
